@@ -162,7 +162,7 @@ Partial Public Class Form3
             .Refresh()
         End With
     End Sub
-    Private Sub Form3_Resize(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Form3_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
         Dim x1, y1 As Integer
         x1 = Me.Width
         y1 = Me.Height

@@ -32,7 +32,7 @@ Partial Public Class Form3
         For Idx = 0 To mintFileCnt - 1
             ' The temp folder is cleared for every file so that RGB.bmp and RGB01.bmp from the
             ' previous file are never picked up for this one.
-            DeleteFiles("C:\Meldaria\temp")
+            DeleteFiles("C:\meldaria\temp")
             mstrConvFile(1) = ListView1.Items(Idx).SubItems(2).Text & "\" & ListView1.Items(Idx).SubItems(1).Text
 
 
@@ -73,7 +73,7 @@ Partial Public Class Form3
                                 ' With no image loaded, nothing is saved for this file and no
                                 ' message is shown.
                                 If Not (.Image Is Nothing) Then
-                                    .Image.Save(DspFile, ImageFormat.Jpeg)
+                                    .Image.Save(DspFile.Replace("\", IO.Path.DirectorySeparatorChar), ImageFormat.Jpeg)
                                 End If
                             End With
                         Case "bmp"
@@ -82,7 +82,7 @@ Partial Public Class Form3
                             DspFile = ListView1.Items(Idx).SubItems(2).Text & "\NewJPG\" & mstrConvFile(2)
                             With PictureBox1
                                 If Not (.Image Is Nothing) Then
-                                    .Image.Save(DspFile, ImageFormat.Bmp)
+                                    .Image.Save(DspFile.Replace("\", IO.Path.DirectorySeparatorChar), ImageFormat.Bmp)
                                 End If
                             End With
                         Case "png"
@@ -91,7 +91,7 @@ Partial Public Class Form3
                             DspFile = ListView1.Items(Idx).SubItems(2).Text & "\NewJPG\" & mstrConvFile(2)
                             With PictureBox1
                                 If Not (.Image Is Nothing) Then
-                                    .Image.Save(DspFile, ImageFormat.Png)
+                                    .Image.Save(DspFile.Replace("\", IO.Path.DirectorySeparatorChar), ImageFormat.Png)
                                 End If
                             End With
                     End Select
@@ -135,7 +135,7 @@ Partial Public Class Form3
                             DspFile = ListView1.Items(Idx).SubItems(2).Text & "\NewJPG\" & mstrConvFile(2)
                             With PictureBox1
                                 If Not (.Image Is Nothing) Then
-                                    .Image.Save(DspFile, ImageFormat.Jpeg)
+                                    .Image.Save(DspFile.Replace("\", IO.Path.DirectorySeparatorChar), ImageFormat.Jpeg)
                                 End If
                             End With
                         Case "bmp"
@@ -144,7 +144,7 @@ Partial Public Class Form3
                             DspFile = ListView1.Items(Idx).SubItems(2).Text & "\NewJPG\" & mstrConvFile(2)
                             With PictureBox1
                                 If Not (.Image Is Nothing) Then
-                                    .Image.Save(DspFile, ImageFormat.Bmp)
+                                    .Image.Save(DspFile.Replace("\", IO.Path.DirectorySeparatorChar), ImageFormat.Bmp)
                                 End If
                             End With
                         Case "png"
@@ -153,7 +153,7 @@ Partial Public Class Form3
                             DspFile = ListView1.Items(Idx).SubItems(2).Text & "\NewJPG\" & mstrConvFile(2)
                             With PictureBox1
                                 If Not (.Image Is Nothing) Then
-                                    .Image.Save(DspFile, ImageFormat.Png)
+                                    .Image.Save(DspFile.Replace("\", IO.Path.DirectorySeparatorChar), ImageFormat.Png)
                                 End If
                             End With
                     End Select

@@ -6,10 +6,10 @@ Partial Public Class Form3
     ''' already be allocated with an upper bound of at least 39. Slots 0 and 1 are not written by
     ''' this method.
     ''' </summary>
-    Private pstrTag1() As String
-    Private pstrTag2() As String
-    Private pstrData() As String
-    Private pstrVR() As String
+    Private pstrTag1(39) As String
+    Private pstrTag2(39) As String
+    Private pstrData(39) As String
+    Private pstrVR(39) As String
     Private pstrSOP01 As String
     Private pstrSOP02 As String
     Private pstrSOP03 As String

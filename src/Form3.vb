@@ -67,7 +67,7 @@ Partial Public Class Form3
             ' Rebuilds the folder by joining every segment but the last (the file name), each
             ' followed by "\", so "C:\img\a.dcm" gives "C:\img\". If the dialog is cancelled,
             ' strPath stays empty.
-            Workstr = strFileName.Split("\"c)
+            Workstr = strFileName.Split("\"c, "/"c)
             If Workstr.GetLowerBound(0) < Workstr.GetUpperBound(0) Then
                 For Cnt2 = Workstr.GetLowerBound(0) To Workstr.GetUpperBound(0) - 1
                     strPath = strPath & Workstr(Cnt2) & "\"
@@ -129,7 +129,7 @@ Partial Public Class Form3
         End With
     End Sub
 
-    Private Sub Form3_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Form3_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         OnInisetLV01()                 'DataGridView1_ListView01
         OnInisetLV02()                 'DataGridView2_ListView02
         With Me.ComboBox1
@@ -222,7 +222,7 @@ Partial Public Class Form3
         If ListView1.SelectedItems.Count = 0 Then Exit Sub
         ' The temp folder is cleared before each display, so a DICOM file is always converted
         ' again.
-        DeleteFiles("C:\Meldaria\temp") ' TEMP 初期化
+        DeleteFiles("C:\meldaria\temp") ' TEMP 初期化
         strAPath(1) = ListView1.SelectedItems(0).SubItems(2).Text & "\" & ListView1.SelectedItems(0).SubItems(1).Text
         strAPath(2) = ListView1.SelectedItems(0).SubItems(1).Text & ""
         '拡張子

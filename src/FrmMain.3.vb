@@ -249,7 +249,7 @@ Partial Public Class FrmMain
                 strFolder = objFileName(0)
                 ' Rebuilds the folder from every path segment except the last, keeping a trailing
                 ' backslash. Example: C:\a\b.dcm gives C:\a\.
-                Saveslite = strFolder.Split("\"c)
+                Saveslite = strFolder.Split("\"c, "/"c)
                 If Saveslite.GetLowerBound(0) < Saveslite.GetUpperBound(0) Then
                     For ii = Saveslite.GetLowerBound(0) To Saveslite.GetUpperBound(0) - 1
                         strTitle = strTitle & Saveslite(ii) & "\"
@@ -522,7 +522,7 @@ Partial Public Class FrmMain
             Button4.PerformClick()
         End If
     End Sub
-    Private Sub FrmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub FrmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim strLimitDate As String
         Dim strTitle As String
         Dim strToday As String

@@ -71,7 +71,7 @@ Partial Public Class FrmMain
         End With
         ' Image numbers are 1-based positions among the matching files, in the order GetFiles
         ' returns them. Other files are skipped and do not advance wLoop.
-        di = New DirectoryInfo("C:\toa\bmpimage\")
+        di = New DirectoryInfo("C:\meldaria\bmpimage\")
         For Each fi In di.GetFiles()
             ' The match is case-sensitive, so only these six spellings count. A name such as
             ' ".Jpeg" is skipped.
@@ -184,7 +184,7 @@ Partial Public Class FrmMain
     ''' Pane sizes follow the mode: the first digit is columns and the second is rows. Panes start
     ''' at Left 146 and Top 3, and together fill Width - 160 by Height - 42.
     ''' </summary>
-    Private Sub FrmMain_Resize(sender As Object, e As EventArgs)
+    Private Sub FrmMain_Resize(sender As Object, e As EventArgs) Handles MyBase.Resize
         Select Case gstrMode
             Case "11"
                 PictureBox3.Visible = False
@@ -780,7 +780,7 @@ Partial Public Class FrmMain
             '作成'
             Directory.CreateDirectory(strPathBMP)
 
-            Dim tPathID1 = "c:\toa\bmpimage\"                           'BMPデータ格納先'
+            Dim tPathID1 = "C:\meldaria\bmpimage\"                           'BMPデータ格納先'
             diS = New DirectoryInfo(tPathID1)
             ' Every file in the folder is copied, not only images, and files of the same name in
             ' the target are overwritten.

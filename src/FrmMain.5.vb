@@ -57,7 +57,7 @@ Partial Public Class FrmMain
             System.IO.Directory.CreateDirectory(strRegPath)
 
             'コピー元のDirectoryInfoオブジェクトを作成する
-            Dim diSrc As New System.IO.DirectoryInfo("c:\meldaria\tempimage\")
+            Dim diSrc As New System.IO.DirectoryInfo("C:\meldaria\tempimage\")
             Dim fi As System.IO.FileInfo
             ' Copies every file at the top level of the temp folder; subfolders are not included.
             ' If the folder does not exist, GetFiles throws. Button17 is the step that creates it.

@@ -36,7 +36,7 @@ Partial Public Class FrmMain
 
         lngNowPos = 1
         ' コピー元のディレクトリ
-        di = New DirectoryInfo("C:\toa\bmpimage\")
+        di = New DirectoryInfo("C:\meldaria\bmpimage\")
         Dim fi2 As FileInfo
         For Each fi2 In di.GetFiles
             gstrImaKbn = fi2.Extension
@@ -56,14 +56,14 @@ Partial Public Class FrmMain
                 ' the source extension, for example SC3 + stamp + .jpg. The counter keeps two
                 ' copies made in the same second apart. File.Copy does not overwrite and throws if
                 ' the name already exists.
-                System.IO.File.Copy(fi2.FullName, "C:\toa\tempimage\" & "SC" & gintSaveNo & Format(Now(), "yyyyMMddHHmmss") & gstrImaKbn)
+                System.IO.File.Copy(fi2.FullName, "C:\meldaria\tempimage\" & "SC" & gintSaveNo & Format(Now(), "yyyyMMddHHmmss") & gstrImaKbn)
                 gintSaveNo = gintSaveNo + 1
             End If
             lngNowPos = lngNowPos + 1
         Next
         ' This counts every file now in the work folder, of any type, not bytes. The count is what
         ' TextBox6 shows.
-        filesize = System.IO.Directory.GetFiles("C:\toa\tempimage\").Length
+        filesize = System.IO.Directory.GetFiles("C:\meldaria\tempimage\").Length
 
         TextBox6.Text = filesize
 
@@ -427,7 +427,7 @@ Partial Public Class FrmMain
 
     Private Sub Button16_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button16.Click
         ' Passes the same work folder that CopyFilesTotempimage copies into.
-        DeleteFiles("C:\toa\tempimage")
+        DeleteFiles("C:\meldaria\tempimage")
     End Sub
 
     ''' <summary>

@@ -20,7 +20,7 @@ Partial Public Class FrmMain
     Friend WithEvents PictureBox26 As System.Windows.Forms.PictureBox
 
     Private gintImageCnt As Integer
-    Private gstrPatZoku(,) As String
+    Private gstrPatZoku(1200, 200) As String
     Private gstrMode As String
 
 #Region "基本処理"
@@ -60,7 +60,7 @@ Partial Public Class FrmMain
 
                 ' Rebuilds the folder from every path segment but the last, keeping a trailing
                 ' backslash, for example "C:\img\a.dcm" gives "C:\img\".
-                strFiles = strFolder.Split("\")
+                strFiles = strFolder.Split("\"c, "/"c)
 
                 If strFiles.GetLowerBound(0) < strFiles.GetUpperBound(0) Then
                     For i = strFiles.GetLowerBound(0) To strFiles.GetUpperBound(0) - 1
