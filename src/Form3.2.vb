@@ -454,9 +454,9 @@ Partial Public Class Form3
                             qq = pdatposi + k + (j - 1) * stockyoko
                             Dim subqq As Integer
                             subqq = stockyoko * stocktate
-                            a(M + 1) = b(qq)
+                            a(M + 1) = b(qq + subqq * 2)
                             a(M + 2) = b(qq + subqq)
-                            a(M + 3) = b(qq + subqq * 2)
+                            a(M + 3) = b(qq)
                         Next k
                     Next j
                     For k = 1 To 54

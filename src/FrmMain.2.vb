@@ -330,7 +330,7 @@ skip:
         Next i
 
         If gintImageCnt <= 1200 Then
-            gstrPatZoku(gintImageCnt, 1) = System.IO.Path.GetFullPath(stroutf)
+            gstrPatZoku(gintImageCnt, 1) = System.IO.Path.GetFullPath(stroutf.Replace("\", "/"))  'GetFiles の FullName と同じ形
             gstrPatZoku(gintImageCnt, 2) = strchozokencon(1)
             gstrPatZoku(gintImageCnt, 3) = strchozokencon(2)
         End If

@@ -53,6 +53,8 @@ Partial Public Class FrmMain
         ' offset of 3.
         xDw = Me.Width - 160
         yDw = Me.Height - 42
+        '枠を現在のレイアウトの大きさに戻してから表示する
+        FrmMain_Resize(Me, e)
 
         ' The mode's first digit is the number of columns and the second is the number of rows, as
         ' the pane offsets below show. Each mode steps back by its own fixed amount.
@@ -61,7 +63,7 @@ Partial Public Class FrmMain
         ElseIf gstrMode = "21" Then
             yosumi = Val(TextBox1.Text & "") - 2
         ElseIf gstrMode = "12" Then
-            yosumi = Val(TextBox1.Text & "") - 3
+            yosumi = Val(TextBox1.Text & "") - 2
         ElseIf gstrMode = "22" Then
             yosumi = Val(TextBox1.Text & "") - 4
         End If

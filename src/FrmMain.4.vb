@@ -22,6 +22,7 @@ Partial Public Class FrmMain
 
         wC1 = Me.Width - 160                                            '画像1枚目の横の最大SIZE'
         wC2 = Me.Height - 42                                            '画像1枚目の高さの最大SIZE'
+        FrmMain_Resize(Me, e)                                           '枠をレイアウトの大きさに戻す'
         ' Each mode advances the first shown image number by its own step. Any other mode leaves
         ' wPos1 at 0.
         Select Case gstrMode
@@ -30,7 +31,7 @@ Partial Public Class FrmMain
             Case "21"
                 wPos1 = Val(TextBox1.Text & "") + 2                     '現在の画像NO'
             Case "12"
-                wPos1 = Val(TextBox1.Text & "") + 3                     '現在の画像NO'
+                wPos1 = Val(TextBox1.Text & "") + 2                     '現在の画像NO'
             Case "22"
                 wPos1 = Val(TextBox1.Text & "") + 4                     '現在の画像NO'
         End Select

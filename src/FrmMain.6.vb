@@ -63,7 +63,7 @@ Partial Public Class FrmMain
         Next
         ' This counts every file now in the work folder, of any type, not bytes. The count is what
         ' TextBox6 shows.
-        filesize = System.IO.Directory.GetFiles("C:\meldaria\tempimage\").Length
+        filesize = New DirectoryInfo("C:\meldaria\tempimage\").GetFiles().Length
 
         TextBox6.Text = filesize
 

@@ -148,115 +148,103 @@ Partial Class FrmMain
         '
         'PictureBox2
         '
-        Me.PictureBox2.Location = New System.Drawing.Point(0, 0)
+        Me.PictureBox2.Location = New System.Drawing.Point(-4000, -4000)
         Me.PictureBox2.Size = New System.Drawing.Size(10, 10)
-        Me.PictureBox2.Visible = False
         Me.PictureBox2.Name = "PictureBox2"
         Me.PictureBox2.TabIndex = 4
         Me.PictureBox2.TabStop = False
         '
         'PictureBox6
         '
-        Me.PictureBox6.Location = New System.Drawing.Point(0, 0)
+        Me.PictureBox6.Location = New System.Drawing.Point(-4000, -4000)
         Me.PictureBox6.Size = New System.Drawing.Size(10, 10)
-        Me.PictureBox6.Visible = False
         Me.PictureBox6.Name = "PictureBox6"
         Me.PictureBox6.TabIndex = 5
         Me.PictureBox6.TabStop = False
         '
         'PictureBox7
         '
-        Me.PictureBox7.Location = New System.Drawing.Point(0, 0)
+        Me.PictureBox7.Location = New System.Drawing.Point(-4000, -4000)
         Me.PictureBox7.Size = New System.Drawing.Size(10, 10)
-        Me.PictureBox7.Visible = False
         Me.PictureBox7.Name = "PictureBox7"
         Me.PictureBox7.TabIndex = 6
         Me.PictureBox7.TabStop = False
         '
         'PictureBox8
         '
-        Me.PictureBox8.Location = New System.Drawing.Point(0, 0)
+        Me.PictureBox8.Location = New System.Drawing.Point(-4000, -4000)
         Me.PictureBox8.Size = New System.Drawing.Size(10, 10)
-        Me.PictureBox8.Visible = False
         Me.PictureBox8.Name = "PictureBox8"
         Me.PictureBox8.TabIndex = 7
         Me.PictureBox8.TabStop = False
         '
         'PictureBox18
         '
-        Me.PictureBox18.Location = New System.Drawing.Point(0, 0)
+        Me.PictureBox18.Location = New System.Drawing.Point(-4000, -4000)
         Me.PictureBox18.Size = New System.Drawing.Size(10, 10)
-        Me.PictureBox18.Visible = False
         Me.PictureBox18.Name = "PictureBox18"
         Me.PictureBox18.TabIndex = 8
         Me.PictureBox18.TabStop = False
         '
         'PictureBox19
         '
-        Me.PictureBox19.Location = New System.Drawing.Point(0, 0)
+        Me.PictureBox19.Location = New System.Drawing.Point(-4000, -4000)
         Me.PictureBox19.Size = New System.Drawing.Size(10, 10)
-        Me.PictureBox19.Visible = False
         Me.PictureBox19.Name = "PictureBox19"
         Me.PictureBox19.TabIndex = 9
         Me.PictureBox19.TabStop = False
         '
         'PictureBox20
         '
-        Me.PictureBox20.Location = New System.Drawing.Point(0, 0)
+        Me.PictureBox20.Location = New System.Drawing.Point(-4000, -4000)
         Me.PictureBox20.Size = New System.Drawing.Size(10, 10)
-        Me.PictureBox20.Visible = False
         Me.PictureBox20.Name = "PictureBox20"
         Me.PictureBox20.TabIndex = 10
         Me.PictureBox20.TabStop = False
         '
         'PictureBox21
         '
-        Me.PictureBox21.Location = New System.Drawing.Point(0, 0)
+        Me.PictureBox21.Location = New System.Drawing.Point(-4000, -4000)
         Me.PictureBox21.Size = New System.Drawing.Size(10, 10)
-        Me.PictureBox21.Visible = False
         Me.PictureBox21.Name = "PictureBox21"
         Me.PictureBox21.TabIndex = 11
         Me.PictureBox21.TabStop = False
         '
         'PictureBox22
         '
-        Me.PictureBox22.Location = New System.Drawing.Point(0, 0)
+        Me.PictureBox22.Location = New System.Drawing.Point(-4000, -4000)
         Me.PictureBox22.Size = New System.Drawing.Size(10, 10)
-        Me.PictureBox22.Visible = False
         Me.PictureBox22.Name = "PictureBox22"
         Me.PictureBox22.TabIndex = 12
         Me.PictureBox22.TabStop = False
         '
         'PictureBox23
         '
-        Me.PictureBox23.Location = New System.Drawing.Point(0, 0)
+        Me.PictureBox23.Location = New System.Drawing.Point(-4000, -4000)
         Me.PictureBox23.Size = New System.Drawing.Size(10, 10)
-        Me.PictureBox23.Visible = False
         Me.PictureBox23.Name = "PictureBox23"
         Me.PictureBox23.TabIndex = 13
         Me.PictureBox23.TabStop = False
         '
         'PictureBox24
         '
-        Me.PictureBox24.Location = New System.Drawing.Point(0, 0)
+        Me.PictureBox24.Location = New System.Drawing.Point(-4000, -4000)
         Me.PictureBox24.Size = New System.Drawing.Size(10, 10)
-        Me.PictureBox24.Visible = False
         Me.PictureBox24.Name = "PictureBox24"
         Me.PictureBox24.TabIndex = 14
         Me.PictureBox24.TabStop = False
         '
         'PictureBox25
         '
-        Me.PictureBox25.Location = New System.Drawing.Point(0, 0)
+        Me.PictureBox25.Location = New System.Drawing.Point(-4000, -4000)
         Me.PictureBox25.Size = New System.Drawing.Size(10, 10)
-        Me.PictureBox25.Visible = False
         Me.PictureBox25.Name = "PictureBox25"
         Me.PictureBox25.TabIndex = 15
         Me.PictureBox25.TabStop = False
         '
         'PictureBox26
         '
-        Me.PictureBox26.Location = New System.Drawing.Point(0, 0)
+        Me.PictureBox26.Location = New System.Drawing.Point(-4000, -4000)
         Me.PictureBox26.Size = New System.Drawing.Size(10, 10)
         Me.PictureBox26.Visible = False
         Me.PictureBox26.Name = "PictureBox26"
