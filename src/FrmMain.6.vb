@@ -419,7 +419,6 @@ Partial Public Class FrmMain
 
         End Select
 
-        g.Dispose()
 
         Exit Sub
     End Sub

@@ -7,7 +7,7 @@ dotnet build -nologo -v q
 out=bin/Debug/net48
 runner=$(dirname "$(find ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48 -name xunit.console.exe)")/xunit.console.exe
 set +e
-MONO_IOMAP=all xvfb-run -a -s "-screen 0 1600x1200x24" mono "$runner" "$out/DicomJpgDispEdit.Tests.dll" -parallel none "$@" | tee "$out/test.log"
+MONO_IOMAP=all timeout 1800 xvfb-run -a -s "-screen 0 1600x1200x24" mono "$runner" "$out/DicomJpgDispEdit.Tests.dll" -parallel none "$@" | tee "$out/test.log"
 rc=${PIPESTATUS[0]}
 set -e
 # The plain closing line: N passed, N failed.

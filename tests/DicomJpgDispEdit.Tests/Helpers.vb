@@ -56,6 +56,9 @@ Public Module Helpers
         m.TextBox7.Text = "SELECTIMG"
         m.RadioButton1.Checked = True
         m.PictureBox1.AllowDrop = True
+        m.Label6.Visible = False
+        m.TextBox5.Visible = False
+        m.Button9.Visible = False
         Return m
     End Function
 
@@ -65,11 +68,19 @@ Public Module Helpers
         Return t.GetMethod(name, AnyMember Or BindingFlags.DeclaredOnly).Invoke(target, args)
     End Function
 
-    Public Sub SetField(target As Object, name As String, value As Object)
+    Private Function FindField(target As Object, name As String) As FieldInfo
         Dim t = target.GetType()
         While t.GetField(name, AnyMember Or BindingFlags.DeclaredOnly) Is Nothing : t = t.BaseType : End While
-        t.GetField(name, AnyMember Or BindingFlags.DeclaredOnly).SetValue(target, value)
+        Return t.GetField(name, AnyMember Or BindingFlags.DeclaredOnly)
+    End Function
+
+    Public Sub SetField(target As Object, name As String, value As Object)
+        FindField(target, name).SetValue(target, value)
     End Sub
+
+    Public Function Field(target As Object, name As String) As Object
+        Return FindField(target, name).GetValue(target)
+    End Function
 
     Public Function Mouse(button As MouseButtons, x As Integer, y As Integer, Optional delta As Integer = 0) As MouseEventArgs
         Return New MouseEventArgs(button, 1, x, y, delta)
