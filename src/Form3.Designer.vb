@@ -176,7 +176,6 @@ Partial Class Form3
         '
         Me.Panel1.Controls.Add(Me.PictureBox2)
         Me.Panel1.Controls.Add(Me.PictureBox1)
-        Me.Panel1.Controls.Add(Me.PictureBox3)
         Me.Panel1.AutoScroll = True
         Me.Panel1.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.Panel1.Location = New System.Drawing.Point(12, 235)
@@ -203,9 +202,8 @@ Partial Class Form3
         '
         'PictureBox3
         '
-        Me.PictureBox3.Location = New System.Drawing.Point(0, 0)
+        Me.PictureBox3.Location = New System.Drawing.Point(-4000, -4000)
         Me.PictureBox3.Size = New System.Drawing.Size(10, 10)
-        Me.PictureBox3.Visible = False
         Me.PictureBox3.Name = "PictureBox3"
         Me.PictureBox3.TabIndex = 2
         Me.PictureBox3.TabStop = False
@@ -217,14 +215,14 @@ Partial Class Form3
         Me.Label19.Size = New System.Drawing.Size(60, 13)
         Me.Label19.Text = "フォルダ"
         Me.Label19.Name = "Label19"
-        Me.Label19.TabIndex = 2
+        Me.Label19.TabIndex = 3
         '
         'TextBox37
         '
         Me.TextBox37.Location = New System.Drawing.Point(510, 12)
         Me.TextBox37.Size = New System.Drawing.Size(180, 20)
         Me.TextBox37.Name = "TextBox37"
-        Me.TextBox37.TabIndex = 3
+        Me.TextBox37.TabIndex = 4
         '
         'Button2
         '
@@ -232,7 +230,7 @@ Partial Class Form3
         Me.Button2.Size = New System.Drawing.Size(80, 24)
         Me.Button2.Text = "フォルダ"
         Me.Button2.Name = "Button2"
-        Me.Button2.TabIndex = 4
+        Me.Button2.TabIndex = 5
         Me.Button2.UseVisualStyleBackColor = True
         '
         'Button3
@@ -241,7 +239,7 @@ Partial Class Form3
         Me.Button3.Size = New System.Drawing.Size(80, 24)
         Me.Button3.Text = "表示"
         Me.Button3.Name = "Button3"
-        Me.Button3.TabIndex = 5
+        Me.Button3.TabIndex = 6
         Me.Button3.UseVisualStyleBackColor = True
         '
         'Button6
@@ -250,7 +248,7 @@ Partial Class Form3
         Me.Button6.Size = New System.Drawing.Size(80, 24)
         Me.Button6.Text = "一括変換"
         Me.Button6.Name = "Button6"
-        Me.Button6.TabIndex = 6
+        Me.Button6.TabIndex = 7
         Me.Button6.UseVisualStyleBackColor = True
         '
         'Label20
@@ -260,7 +258,7 @@ Partial Class Form3
         Me.Label20.Size = New System.Drawing.Size(60, 13)
         Me.Label20.Text = "検査種別"
         Me.Label20.Name = "Label20"
-        Me.Label20.TabIndex = 7
+        Me.Label20.TabIndex = 8
         '
         'ComboBox1
         '
@@ -268,7 +266,7 @@ Partial Class Form3
         Me.ComboBox1.Location = New System.Drawing.Point(510, 66)
         Me.ComboBox1.Size = New System.Drawing.Size(95, 21)
         Me.ComboBox1.Name = "ComboBox1"
-        Me.ComboBox1.TabIndex = 8
+        Me.ComboBox1.TabIndex = 9
         '
         'Label21
         '
@@ -277,14 +275,14 @@ Partial Class Form3
         Me.Label21.Size = New System.Drawing.Size(60, 13)
         Me.Label21.Text = "検査日"
         Me.Label21.Name = "Label21"
-        Me.Label21.TabIndex = 9
+        Me.Label21.TabIndex = 10
         '
         'DateTimePicker1
         '
         Me.DateTimePicker1.Location = New System.Drawing.Point(510, 92)
         Me.DateTimePicker1.Size = New System.Drawing.Size(180, 20)
         Me.DateTimePicker1.Name = "DateTimePicker1"
-        Me.DateTimePicker1.TabIndex = 10
+        Me.DateTimePicker1.TabIndex = 11
         '
         'Label22
         '
@@ -293,7 +291,7 @@ Partial Class Form3
         Me.Label22.Size = New System.Drawing.Size(60, 13)
         Me.Label22.Text = "文字サイズ"
         Me.Label22.Name = "Label22"
-        Me.Label22.TabIndex = 11
+        Me.Label22.TabIndex = 12
         '
         'ComboBox2
         '
@@ -301,7 +299,7 @@ Partial Class Form3
         Me.ComboBox2.Location = New System.Drawing.Point(530, 118)
         Me.ComboBox2.Size = New System.Drawing.Size(75, 21)
         Me.ComboBox2.Name = "ComboBox2"
-        Me.ComboBox2.TabIndex = 12
+        Me.ComboBox2.TabIndex = 13
         '
         'Label23
         '
@@ -310,7 +308,7 @@ Partial Class Form3
         Me.Label23.Size = New System.Drawing.Size(60, 13)
         Me.Label23.Text = "背景色"
         Me.Label23.Name = "Label23"
-        Me.Label23.TabIndex = 13
+        Me.Label23.TabIndex = 14
         '
         'ComboBox3
         '
@@ -318,7 +316,7 @@ Partial Class Form3
         Me.ComboBox3.Location = New System.Drawing.Point(530, 144)
         Me.ComboBox3.Size = New System.Drawing.Size(75, 21)
         Me.ComboBox3.Name = "ComboBox3"
-        Me.ComboBox3.TabIndex = 14
+        Me.ComboBox3.TabIndex = 15
         '
         'Label24
         '
@@ -327,7 +325,7 @@ Partial Class Form3
         Me.Label24.Size = New System.Drawing.Size(60, 13)
         Me.Label24.Text = "文字色"
         Me.Label24.Name = "Label24"
-        Me.Label24.TabIndex = 15
+        Me.Label24.TabIndex = 16
         '
         'ComboBox4
         '
@@ -335,7 +333,7 @@ Partial Class Form3
         Me.ComboBox4.Location = New System.Drawing.Point(530, 170)
         Me.ComboBox4.Size = New System.Drawing.Size(75, 21)
         Me.ComboBox4.Name = "ComboBox4"
-        Me.ComboBox4.TabIndex = 16
+        Me.ComboBox4.TabIndex = 17
         '
         'Label25
         '
@@ -344,7 +342,7 @@ Partial Class Form3
         Me.Label25.Size = New System.Drawing.Size(60, 13)
         Me.Label25.Text = "保存形式"
         Me.Label25.Name = "Label25"
-        Me.Label25.TabIndex = 17
+        Me.Label25.TabIndex = 18
         '
         'ComboBox5
         '
@@ -352,7 +350,7 @@ Partial Class Form3
         Me.ComboBox5.Location = New System.Drawing.Point(530, 196)
         Me.ComboBox5.Size = New System.Drawing.Size(75, 21)
         Me.ComboBox5.Name = "ComboBox5"
-        Me.ComboBox5.TabIndex = 18
+        Me.ComboBox5.TabIndex = 19
         '
         'Button14
         '
@@ -360,7 +358,7 @@ Partial Class Form3
         Me.Button14.Size = New System.Drawing.Size(80, 24)
         Me.Button14.Text = "文字入れ"
         Me.Button14.Name = "Button14"
-        Me.Button14.TabIndex = 19
+        Me.Button14.TabIndex = 20
         Me.Button14.UseVisualStyleBackColor = True
         '
         'Button15
@@ -369,7 +367,7 @@ Partial Class Form3
         Me.Button15.Size = New System.Drawing.Size(80, 24)
         Me.Button15.Text = "縮小表示"
         Me.Button15.Name = "Button15"
-        Me.Button15.TabIndex = 20
+        Me.Button15.TabIndex = 21
         Me.Button15.UseVisualStyleBackColor = True
         '
         'Button16
@@ -378,7 +376,7 @@ Partial Class Form3
         Me.Button16.Size = New System.Drawing.Size(80, 24)
         Me.Button16.Text = "H"
         Me.Button16.Name = "Button16"
-        Me.Button16.TabIndex = 21
+        Me.Button16.TabIndex = 22
         Me.Button16.UseVisualStyleBackColor = True
         '
         'Button1
@@ -387,7 +385,7 @@ Partial Class Form3
         Me.Button1.Size = New System.Drawing.Size(80, 24)
         Me.Button1.Text = "閉じる"
         Me.Button1.Name = "Button1"
-        Me.Button1.TabIndex = 22
+        Me.Button1.TabIndex = 23
         Me.Button1.UseVisualStyleBackColor = True
         '
         'Label26
@@ -397,7 +395,7 @@ Partial Class Form3
         Me.Label26.Size = New System.Drawing.Size(60, 13)
         Me.Label26.Text = "始X"
         Me.Label26.Name = "Label26"
-        Me.Label26.TabIndex = 23
+        Me.Label26.TabIndex = 24
         '
         'Label27
         '
@@ -406,7 +404,7 @@ Partial Class Form3
         Me.Label27.Size = New System.Drawing.Size(60, 13)
         Me.Label27.Text = "始Y"
         Me.Label27.Name = "Label27"
-        Me.Label27.TabIndex = 24
+        Me.Label27.TabIndex = 25
         '
         'Label28
         '
@@ -415,7 +413,7 @@ Partial Class Form3
         Me.Label28.Size = New System.Drawing.Size(60, 13)
         Me.Label28.Text = "終X"
         Me.Label28.Name = "Label28"
-        Me.Label28.TabIndex = 25
+        Me.Label28.TabIndex = 26
         '
         'Label29
         '
@@ -424,7 +422,7 @@ Partial Class Form3
         Me.Label29.Size = New System.Drawing.Size(60, 13)
         Me.Label29.Text = "終Y"
         Me.Label29.Name = "Label29"
-        Me.Label29.TabIndex = 26
+        Me.Label29.TabIndex = 27
         '
         'Label30
         '
@@ -433,7 +431,7 @@ Partial Class Form3
         Me.Label30.Size = New System.Drawing.Size(60, 13)
         Me.Label30.Text = "文字"
         Me.Label30.Name = "Label30"
-        Me.Label30.TabIndex = 27
+        Me.Label30.TabIndex = 28
         '
         'RadioButton1
         '
@@ -442,7 +440,7 @@ Partial Class Form3
         Me.RadioButton1.Size = New System.Drawing.Size(30, 17)
         Me.RadioButton1.Text = "1"
         Me.RadioButton1.Name = "RadioButton1"
-        Me.RadioButton1.TabIndex = 28
+        Me.RadioButton1.TabIndex = 29
         Me.RadioButton1.UseVisualStyleBackColor = True
         '
         'TextBox9
@@ -450,35 +448,35 @@ Partial Class Form3
         Me.TextBox9.Location = New System.Drawing.Point(730, 20)
         Me.TextBox9.Size = New System.Drawing.Size(38, 20)
         Me.TextBox9.Name = "TextBox9"
-        Me.TextBox9.TabIndex = 29
+        Me.TextBox9.TabIndex = 30
         '
         'TextBox10
         '
         Me.TextBox10.Location = New System.Drawing.Point(770, 20)
         Me.TextBox10.Size = New System.Drawing.Size(38, 20)
         Me.TextBox10.Name = "TextBox10"
-        Me.TextBox10.TabIndex = 30
+        Me.TextBox10.TabIndex = 31
         '
         'TextBox11
         '
         Me.TextBox11.Location = New System.Drawing.Point(810, 20)
         Me.TextBox11.Size = New System.Drawing.Size(38, 20)
         Me.TextBox11.Name = "TextBox11"
-        Me.TextBox11.TabIndex = 31
+        Me.TextBox11.TabIndex = 32
         '
         'TextBox12
         '
         Me.TextBox12.Location = New System.Drawing.Point(850, 20)
         Me.TextBox12.Size = New System.Drawing.Size(38, 20)
         Me.TextBox12.Name = "TextBox12"
-        Me.TextBox12.TabIndex = 32
+        Me.TextBox12.TabIndex = 33
         '
         'TextBox1
         '
         Me.TextBox1.Location = New System.Drawing.Point(890, 20)
         Me.TextBox1.Size = New System.Drawing.Size(100, 20)
         Me.TextBox1.Name = "TextBox1"
-        Me.TextBox1.TabIndex = 33
+        Me.TextBox1.TabIndex = 34
         '
         'Button7
         '
@@ -486,7 +484,7 @@ Partial Class Form3
         Me.Button7.Size = New System.Drawing.Size(30, 22)
         Me.Button7.Text = "C"
         Me.Button7.Name = "Button7"
-        Me.Button7.TabIndex = 34
+        Me.Button7.TabIndex = 35
         Me.Button7.UseVisualStyleBackColor = True
         '
         'RadioButton2
@@ -496,7 +494,7 @@ Partial Class Form3
         Me.RadioButton2.Size = New System.Drawing.Size(30, 17)
         Me.RadioButton2.Text = "2"
         Me.RadioButton2.Name = "RadioButton2"
-        Me.RadioButton2.TabIndex = 35
+        Me.RadioButton2.TabIndex = 36
         Me.RadioButton2.UseVisualStyleBackColor = True
         '
         'TextBox13
@@ -504,35 +502,35 @@ Partial Class Form3
         Me.TextBox13.Location = New System.Drawing.Point(730, 46)
         Me.TextBox13.Size = New System.Drawing.Size(38, 20)
         Me.TextBox13.Name = "TextBox13"
-        Me.TextBox13.TabIndex = 36
+        Me.TextBox13.TabIndex = 37
         '
         'TextBox14
         '
         Me.TextBox14.Location = New System.Drawing.Point(770, 46)
         Me.TextBox14.Size = New System.Drawing.Size(38, 20)
         Me.TextBox14.Name = "TextBox14"
-        Me.TextBox14.TabIndex = 37
+        Me.TextBox14.TabIndex = 38
         '
         'TextBox15
         '
         Me.TextBox15.Location = New System.Drawing.Point(810, 46)
         Me.TextBox15.Size = New System.Drawing.Size(38, 20)
         Me.TextBox15.Name = "TextBox15"
-        Me.TextBox15.TabIndex = 38
+        Me.TextBox15.TabIndex = 39
         '
         'TextBox16
         '
         Me.TextBox16.Location = New System.Drawing.Point(850, 46)
         Me.TextBox16.Size = New System.Drawing.Size(38, 20)
         Me.TextBox16.Name = "TextBox16"
-        Me.TextBox16.TabIndex = 39
+        Me.TextBox16.TabIndex = 40
         '
         'TextBox2
         '
         Me.TextBox2.Location = New System.Drawing.Point(890, 46)
         Me.TextBox2.Size = New System.Drawing.Size(100, 20)
         Me.TextBox2.Name = "TextBox2"
-        Me.TextBox2.TabIndex = 40
+        Me.TextBox2.TabIndex = 41
         '
         'Button8
         '
@@ -540,7 +538,7 @@ Partial Class Form3
         Me.Button8.Size = New System.Drawing.Size(30, 22)
         Me.Button8.Text = "C"
         Me.Button8.Name = "Button8"
-        Me.Button8.TabIndex = 41
+        Me.Button8.TabIndex = 42
         Me.Button8.UseVisualStyleBackColor = True
         '
         'RadioButton3
@@ -550,7 +548,7 @@ Partial Class Form3
         Me.RadioButton3.Size = New System.Drawing.Size(30, 17)
         Me.RadioButton3.Text = "3"
         Me.RadioButton3.Name = "RadioButton3"
-        Me.RadioButton3.TabIndex = 42
+        Me.RadioButton3.TabIndex = 43
         Me.RadioButton3.UseVisualStyleBackColor = True
         '
         'TextBox17
@@ -558,35 +556,35 @@ Partial Class Form3
         Me.TextBox17.Location = New System.Drawing.Point(730, 72)
         Me.TextBox17.Size = New System.Drawing.Size(38, 20)
         Me.TextBox17.Name = "TextBox17"
-        Me.TextBox17.TabIndex = 43
+        Me.TextBox17.TabIndex = 44
         '
         'TextBox18
         '
         Me.TextBox18.Location = New System.Drawing.Point(770, 72)
         Me.TextBox18.Size = New System.Drawing.Size(38, 20)
         Me.TextBox18.Name = "TextBox18"
-        Me.TextBox18.TabIndex = 44
+        Me.TextBox18.TabIndex = 45
         '
         'TextBox19
         '
         Me.TextBox19.Location = New System.Drawing.Point(810, 72)
         Me.TextBox19.Size = New System.Drawing.Size(38, 20)
         Me.TextBox19.Name = "TextBox19"
-        Me.TextBox19.TabIndex = 45
+        Me.TextBox19.TabIndex = 46
         '
         'TextBox20
         '
         Me.TextBox20.Location = New System.Drawing.Point(850, 72)
         Me.TextBox20.Size = New System.Drawing.Size(38, 20)
         Me.TextBox20.Name = "TextBox20"
-        Me.TextBox20.TabIndex = 46
+        Me.TextBox20.TabIndex = 47
         '
         'TextBox3
         '
         Me.TextBox3.Location = New System.Drawing.Point(890, 72)
         Me.TextBox3.Size = New System.Drawing.Size(100, 20)
         Me.TextBox3.Name = "TextBox3"
-        Me.TextBox3.TabIndex = 47
+        Me.TextBox3.TabIndex = 48
         '
         'Button9
         '
@@ -594,7 +592,7 @@ Partial Class Form3
         Me.Button9.Size = New System.Drawing.Size(30, 22)
         Me.Button9.Text = "C"
         Me.Button9.Name = "Button9"
-        Me.Button9.TabIndex = 48
+        Me.Button9.TabIndex = 49
         Me.Button9.UseVisualStyleBackColor = True
         '
         'RadioButton4
@@ -604,7 +602,7 @@ Partial Class Form3
         Me.RadioButton4.Size = New System.Drawing.Size(30, 17)
         Me.RadioButton4.Text = "4"
         Me.RadioButton4.Name = "RadioButton4"
-        Me.RadioButton4.TabIndex = 49
+        Me.RadioButton4.TabIndex = 50
         Me.RadioButton4.UseVisualStyleBackColor = True
         '
         'TextBox21
@@ -612,35 +610,35 @@ Partial Class Form3
         Me.TextBox21.Location = New System.Drawing.Point(730, 98)
         Me.TextBox21.Size = New System.Drawing.Size(38, 20)
         Me.TextBox21.Name = "TextBox21"
-        Me.TextBox21.TabIndex = 50
+        Me.TextBox21.TabIndex = 51
         '
         'TextBox22
         '
         Me.TextBox22.Location = New System.Drawing.Point(770, 98)
         Me.TextBox22.Size = New System.Drawing.Size(38, 20)
         Me.TextBox22.Name = "TextBox22"
-        Me.TextBox22.TabIndex = 51
+        Me.TextBox22.TabIndex = 52
         '
         'TextBox23
         '
         Me.TextBox23.Location = New System.Drawing.Point(810, 98)
         Me.TextBox23.Size = New System.Drawing.Size(38, 20)
         Me.TextBox23.Name = "TextBox23"
-        Me.TextBox23.TabIndex = 52
+        Me.TextBox23.TabIndex = 53
         '
         'TextBox24
         '
         Me.TextBox24.Location = New System.Drawing.Point(850, 98)
         Me.TextBox24.Size = New System.Drawing.Size(38, 20)
         Me.TextBox24.Name = "TextBox24"
-        Me.TextBox24.TabIndex = 53
+        Me.TextBox24.TabIndex = 54
         '
         'TextBox4
         '
         Me.TextBox4.Location = New System.Drawing.Point(890, 98)
         Me.TextBox4.Size = New System.Drawing.Size(100, 20)
         Me.TextBox4.Name = "TextBox4"
-        Me.TextBox4.TabIndex = 54
+        Me.TextBox4.TabIndex = 55
         '
         'Button10
         '
@@ -648,7 +646,7 @@ Partial Class Form3
         Me.Button10.Size = New System.Drawing.Size(30, 22)
         Me.Button10.Text = "C"
         Me.Button10.Name = "Button10"
-        Me.Button10.TabIndex = 55
+        Me.Button10.TabIndex = 56
         Me.Button10.UseVisualStyleBackColor = True
         '
         'RadioButton8
@@ -658,7 +656,7 @@ Partial Class Form3
         Me.RadioButton8.Size = New System.Drawing.Size(30, 17)
         Me.RadioButton8.Text = "8"
         Me.RadioButton8.Name = "RadioButton8"
-        Me.RadioButton8.TabIndex = 56
+        Me.RadioButton8.TabIndex = 57
         Me.RadioButton8.UseVisualStyleBackColor = True
         '
         'TextBox25
@@ -666,35 +664,35 @@ Partial Class Form3
         Me.TextBox25.Location = New System.Drawing.Point(730, 124)
         Me.TextBox25.Size = New System.Drawing.Size(38, 20)
         Me.TextBox25.Name = "TextBox25"
-        Me.TextBox25.TabIndex = 57
+        Me.TextBox25.TabIndex = 58
         '
         'TextBox26
         '
         Me.TextBox26.Location = New System.Drawing.Point(770, 124)
         Me.TextBox26.Size = New System.Drawing.Size(38, 20)
         Me.TextBox26.Name = "TextBox26"
-        Me.TextBox26.TabIndex = 58
+        Me.TextBox26.TabIndex = 59
         '
         'TextBox27
         '
         Me.TextBox27.Location = New System.Drawing.Point(810, 124)
         Me.TextBox27.Size = New System.Drawing.Size(38, 20)
         Me.TextBox27.Name = "TextBox27"
-        Me.TextBox27.TabIndex = 59
+        Me.TextBox27.TabIndex = 60
         '
         'TextBox28
         '
         Me.TextBox28.Location = New System.Drawing.Point(850, 124)
         Me.TextBox28.Size = New System.Drawing.Size(38, 20)
         Me.TextBox28.Name = "TextBox28"
-        Me.TextBox28.TabIndex = 60
+        Me.TextBox28.TabIndex = 61
         '
         'TextBox8
         '
         Me.TextBox8.Location = New System.Drawing.Point(890, 124)
         Me.TextBox8.Size = New System.Drawing.Size(100, 20)
         Me.TextBox8.Name = "TextBox8"
-        Me.TextBox8.TabIndex = 61
+        Me.TextBox8.TabIndex = 62
         '
         'Button11
         '
@@ -702,7 +700,7 @@ Partial Class Form3
         Me.Button11.Size = New System.Drawing.Size(30, 22)
         Me.Button11.Text = "C"
         Me.Button11.Name = "Button11"
-        Me.Button11.TabIndex = 62
+        Me.Button11.TabIndex = 63
         Me.Button11.UseVisualStyleBackColor = True
         '
         'RadioButton5
@@ -712,7 +710,7 @@ Partial Class Form3
         Me.RadioButton5.Size = New System.Drawing.Size(30, 17)
         Me.RadioButton5.Text = "5"
         Me.RadioButton5.Name = "RadioButton5"
-        Me.RadioButton5.TabIndex = 63
+        Me.RadioButton5.TabIndex = 64
         Me.RadioButton5.UseVisualStyleBackColor = True
         '
         'TextBox29
@@ -720,35 +718,35 @@ Partial Class Form3
         Me.TextBox29.Location = New System.Drawing.Point(730, 150)
         Me.TextBox29.Size = New System.Drawing.Size(38, 20)
         Me.TextBox29.Name = "TextBox29"
-        Me.TextBox29.TabIndex = 64
+        Me.TextBox29.TabIndex = 65
         '
         'TextBox30
         '
         Me.TextBox30.Location = New System.Drawing.Point(770, 150)
         Me.TextBox30.Size = New System.Drawing.Size(38, 20)
         Me.TextBox30.Name = "TextBox30"
-        Me.TextBox30.TabIndex = 65
+        Me.TextBox30.TabIndex = 66
         '
         'TextBox31
         '
         Me.TextBox31.Location = New System.Drawing.Point(810, 150)
         Me.TextBox31.Size = New System.Drawing.Size(38, 20)
         Me.TextBox31.Name = "TextBox31"
-        Me.TextBox31.TabIndex = 66
+        Me.TextBox31.TabIndex = 67
         '
         'TextBox32
         '
         Me.TextBox32.Location = New System.Drawing.Point(850, 150)
         Me.TextBox32.Size = New System.Drawing.Size(38, 20)
         Me.TextBox32.Name = "TextBox32"
-        Me.TextBox32.TabIndex = 67
+        Me.TextBox32.TabIndex = 68
         '
         'TextBox5
         '
         Me.TextBox5.Location = New System.Drawing.Point(890, 150)
         Me.TextBox5.Size = New System.Drawing.Size(100, 20)
         Me.TextBox5.Name = "TextBox5"
-        Me.TextBox5.TabIndex = 68
+        Me.TextBox5.TabIndex = 69
         '
         'Button12
         '
@@ -756,7 +754,7 @@ Partial Class Form3
         Me.Button12.Size = New System.Drawing.Size(30, 22)
         Me.Button12.Text = "C"
         Me.Button12.Name = "Button12"
-        Me.Button12.TabIndex = 69
+        Me.Button12.TabIndex = 70
         Me.Button12.UseVisualStyleBackColor = True
         '
         'RadioButton6
@@ -766,7 +764,7 @@ Partial Class Form3
         Me.RadioButton6.Size = New System.Drawing.Size(30, 17)
         Me.RadioButton6.Text = "6"
         Me.RadioButton6.Name = "RadioButton6"
-        Me.RadioButton6.TabIndex = 70
+        Me.RadioButton6.TabIndex = 71
         Me.RadioButton6.UseVisualStyleBackColor = True
         '
         'TextBox33
@@ -774,35 +772,35 @@ Partial Class Form3
         Me.TextBox33.Location = New System.Drawing.Point(730, 176)
         Me.TextBox33.Size = New System.Drawing.Size(38, 20)
         Me.TextBox33.Name = "TextBox33"
-        Me.TextBox33.TabIndex = 71
+        Me.TextBox33.TabIndex = 72
         '
         'TextBox34
         '
         Me.TextBox34.Location = New System.Drawing.Point(770, 176)
         Me.TextBox34.Size = New System.Drawing.Size(38, 20)
         Me.TextBox34.Name = "TextBox34"
-        Me.TextBox34.TabIndex = 72
+        Me.TextBox34.TabIndex = 73
         '
         'TextBox35
         '
         Me.TextBox35.Location = New System.Drawing.Point(810, 176)
         Me.TextBox35.Size = New System.Drawing.Size(38, 20)
         Me.TextBox35.Name = "TextBox35"
-        Me.TextBox35.TabIndex = 73
+        Me.TextBox35.TabIndex = 74
         '
         'TextBox36
         '
         Me.TextBox36.Location = New System.Drawing.Point(850, 176)
         Me.TextBox36.Size = New System.Drawing.Size(38, 20)
         Me.TextBox36.Name = "TextBox36"
-        Me.TextBox36.TabIndex = 74
+        Me.TextBox36.TabIndex = 75
         '
         'TextBox7
         '
         Me.TextBox7.Location = New System.Drawing.Point(890, 176)
         Me.TextBox7.Size = New System.Drawing.Size(100, 20)
         Me.TextBox7.Name = "TextBox7"
-        Me.TextBox7.TabIndex = 75
+        Me.TextBox7.TabIndex = 76
         '
         'Button13
         '
@@ -810,7 +808,7 @@ Partial Class Form3
         Me.Button13.Size = New System.Drawing.Size(30, 22)
         Me.Button13.Text = "C"
         Me.Button13.Name = "Button13"
-        Me.Button13.TabIndex = 76
+        Me.Button13.TabIndex = 77
         Me.Button13.UseVisualStyleBackColor = True
         '
         'RadioButton7
@@ -820,7 +818,7 @@ Partial Class Form3
         Me.RadioButton7.Size = New System.Drawing.Size(30, 17)
         Me.RadioButton7.Text = "7"
         Me.RadioButton7.Name = "RadioButton7"
-        Me.RadioButton7.TabIndex = 77
+        Me.RadioButton7.TabIndex = 78
         Me.RadioButton7.UseVisualStyleBackColor = True
         '
         'TextBox38
@@ -828,35 +826,35 @@ Partial Class Form3
         Me.TextBox38.Location = New System.Drawing.Point(730, 202)
         Me.TextBox38.Size = New System.Drawing.Size(38, 20)
         Me.TextBox38.Name = "TextBox38"
-        Me.TextBox38.TabIndex = 78
+        Me.TextBox38.TabIndex = 79
         '
         'TextBox39
         '
         Me.TextBox39.Location = New System.Drawing.Point(770, 202)
         Me.TextBox39.Size = New System.Drawing.Size(38, 20)
         Me.TextBox39.Name = "TextBox39"
-        Me.TextBox39.TabIndex = 79
+        Me.TextBox39.TabIndex = 80
         '
         'TextBox40
         '
         Me.TextBox40.Location = New System.Drawing.Point(810, 202)
         Me.TextBox40.Size = New System.Drawing.Size(38, 20)
         Me.TextBox40.Name = "TextBox40"
-        Me.TextBox40.TabIndex = 80
+        Me.TextBox40.TabIndex = 81
         '
         'TextBox41
         '
         Me.TextBox41.Location = New System.Drawing.Point(850, 202)
         Me.TextBox41.Size = New System.Drawing.Size(38, 20)
         Me.TextBox41.Name = "TextBox41"
-        Me.TextBox41.TabIndex = 81
+        Me.TextBox41.TabIndex = 82
         '
         'TextBox6
         '
         Me.TextBox6.Location = New System.Drawing.Point(890, 202)
         Me.TextBox6.Size = New System.Drawing.Size(100, 20)
         Me.TextBox6.Name = "TextBox6"
-        Me.TextBox6.TabIndex = 82
+        Me.TextBox6.TabIndex = 83
         '
         'Button17
         '
@@ -864,7 +862,7 @@ Partial Class Form3
         Me.Button17.Size = New System.Drawing.Size(30, 22)
         Me.Button17.Text = "C"
         Me.Button17.Name = "Button17"
-        Me.Button17.TabIndex = 83
+        Me.Button17.TabIndex = 84
         Me.Button17.UseVisualStyleBackColor = True
         '
         'Form3
@@ -956,6 +954,7 @@ Partial Class Form3
         Me.Controls.Add(Me.Button2)
         Me.Controls.Add(Me.TextBox37)
         Me.Controls.Add(Me.Label19)
+        Me.Controls.Add(Me.PictureBox3)
         Me.Controls.Add(Me.Panel1)
         Me.Controls.Add(Me.TabControl1)
         Me.Name = "Form3"
