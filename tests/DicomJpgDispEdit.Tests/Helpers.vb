@@ -86,43 +86,25 @@ Public Module Helpers
         Return New MouseEventArgs(button, 1, x, y, delta)
     End Function
 
-    ' Answers the next modal dialog from a timer: message boxes are recorded and closed, other
-    ' dialogs are handed to the action.
-    Public Sub Answer(Optional action As Action(Of Form) = Nothing)
+    ' Answers modal dialogs from a timer, each once it has stood a tick (so its Load has run):
+    ' message boxes are recorded and closed, other dialogs are handed to the action. Only the next
+    ' dialog is answered, or every one until the returned timer is stopped.
+    Public Function Answer(Optional action As Action(Of Form) = Nothing, Optional every As Boolean = False) As Timer
         Dim t As New Timer With {.Interval = 100}
+        Dim waiting As Form = Nothing
         AddHandler t.Tick,
             Sub()
-                For Each f As Form In Application.OpenForms
-                    If Not f.Modal Then Continue For
-                    t.Stop()
-                    Seen = Application.OpenForms.Cast(Of Form).ToList()
-                    If f.GetType().Name = "MessageBoxForm" Then
-                        Messages.Add(CStr(f.GetType().GetField("msgbox_text", AnyMember).GetValue(f)))
-                        f.Close()
-                    Else
-                        action(f)
-                    End If
-                    Exit For
-                Next
-            End Sub
-        t.Start()
-    End Sub
-
-    ' Answers every modal dialog that comes until the returned timer is stopped.
-    Public Function AnswerAll(Optional action As Action(Of Form) = Nothing) As Timer
-        Dim t As New Timer With {.Interval = 100}
-        AddHandler t.Tick,
-            Sub()
-                For Each f As Form In Application.OpenForms
-                    If Not f.Modal Then Continue For
-                    If f.GetType().Name = "MessageBoxForm" Then
-                        Messages.Add(CStr(f.GetType().GetField("msgbox_text", AnyMember).GetValue(f)))
-                        f.Close()
-                    ElseIf action IsNot Nothing Then
-                        action(f)
-                    End If
-                    Exit For
-                Next
+                Dim f = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(o) o.Modal AndAlso o.Visible)
+                If f Is Nothing OrElse f IsNot waiting Then waiting = f : Return
+                waiting = Nothing
+                If Not every Then t.Stop()
+                Seen = Application.OpenForms.Cast(Of Form).ToList()
+                If f.GetType().Name = "MessageBoxForm" Then
+                    Messages.Add(CStr(f.GetType().GetField("msgbox_text", AnyMember).GetValue(f)))
+                    f.Close()
+                Else
+                    action(f)
+                End If
             End Sub
         t.Start()
         Return t

@@ -166,7 +166,7 @@ Public Class LayoutPrintTests
         Dim picked = New DirectoryInfo(Selection).GetFiles().Single().Name
 
         Dim save = NewFolder("save")
-        Dim answering = AnswerAll(ChooseFolder(save))
+        Dim answering = Answer(ChooseFolder(save), True)
         m.Button15.PerformClick()
         m.TextBox7.Text = "MINE"
         m.Button15.PerformClick()

@@ -8,6 +8,8 @@ Public Class StartTests
         Dim app As New Dicom_JpgDispEdit.My.MyApplication
         Answer()
         app.Run(New String() {})
+        ' Takes the ended program's quit message, which would end the next test's first dialog.
+        Application.DoEvents()
         Assert.Equal({"試用期限がきました。"}, Messages)
         Dim main = Seen.OfType(Of FrmMain).Single()
         Assert.True(main.IsDisposed)
