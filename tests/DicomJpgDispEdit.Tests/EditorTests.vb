@@ -83,14 +83,20 @@ Public Class EditorTests
         Dim d As String = Nothing
         Dim f3 = Listed(d)
         ShowItem(f3, "b.png")
-        f3.RadioButton2.Checked = True
-        Invoke(f3, "PictureBox1_MouseDown", f3.PictureBox1, Mouse(MouseButtons.Left, 10, 5))
-        Invoke(f3, "PictureBox1_MouseUp", f3.PictureBox1, Mouse(MouseButtons.Left, 60, 40))
-        Assert.Equal({"10", "5", "60", "40"}, {f3.TextBox13.Text, f3.TextBox14.Text, f3.TextBox15.Text, f3.TextBox16.Text})
-        Assert.Equal("", f3.TextBox9.Text)
+        ' Each area: its radio button, its four corner boxes and its clear button.
+        Dim areas = {(1, 9, 7), (2, 13, 8), (3, 17, 9), (4, 21, 10), (8, 25, 11), (5, 29, 12), (6, 33, 13), (7, 38, 17)}
+        Dim box = Function(n As Integer) f3.Controls.Find("TextBox" & n, True)(0)
+        For Each a In areas
+            CType(f3.Controls.Find("RadioButton" & a.Item1, True)(0), RadioButton).Checked = True
+            Invoke(f3, "PictureBox1_MouseDown", f3.PictureBox1, Mouse(MouseButtons.Left, 10, 5 + a.Item1))
+            Invoke(f3, "PictureBox1_MouseUp", f3.PictureBox1, Mouse(MouseButtons.Left, 60, 40))
+            Assert.Equal({"10", CStr(5 + a.Item1), "60", "40"}, Enumerable.Range(a.Item2, 4).Select(Function(n) box(n).Text))
+        Next
         Assert.Equal(Color.Magenta.ToArgb(), CType(f3.PictureBox1.Image, Bitmap).GetPixel(10, 20).ToArgb())
-        f3.Button8.PerformClick()
-        Assert.Equal({"", "", "", ""}, {f3.TextBox13.Text, f3.TextBox14.Text, f3.TextBox15.Text, f3.TextBox16.Text})
+        For Each a In areas
+            CType(f3.Controls.Find("Button" & a.Item3, True)(0), Button).PerformClick()
+            Assert.All(Enumerable.Range(a.Item2, 4), Sub(n) Assert.Equal("", box(n).Text))
+        Next
     End Sub
 
     Private Shared Function CountColour(b As Bitmap, area As Rectangle, c As Color) As Integer

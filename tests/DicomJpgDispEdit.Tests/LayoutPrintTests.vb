@@ -142,6 +142,7 @@ Public Class LayoutPrintTests
                        f2.Button1.PerformClick()
                    End Sub)
             CType(l(0), Button).PerformClick()
+            Assert.Equal({"OK", "PDF"}, {gstrPrintMode, gstrPriterName})
             Dim places = CType(l(1), PointF())
             Dim pdf = NewPdf(before, pdfs)
             Assert.NotNull(pdf)
