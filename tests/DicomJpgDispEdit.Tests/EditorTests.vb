@@ -5,17 +5,19 @@ Imports Dicom_JpgDispEdit
 Public Class EditorTests
     Inherits FormTest
 
-    ' A folder with an RGB DICOM (planar 1), a PNG and a text file, listed in a shown editor.
-    Private Shared Function Listed(ByRef folder As String) As Form3
+    Private Shared ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "djde", "editor")
+
+    ' Folder with an RGB DICOM (planar 1), a PNG and a text file, listed in a shown editor.
+    Private Shared Function Listed() As Form3
         Behind()
-        folder = NewFolder("editor")
+        NewFolder("editor")
         Dim planes = Enumerable.Repeat(CByte(200), 384).Concat(Enumerable.Repeat(CByte(50), 384)).Concat(Enumerable.Repeat(CByte(10), 384)).ToArray()
-        WriteDicom(Path.Combine(folder, "a.dcm"), False, DicomImage("20240118", "RGB1", "RGB", 8, 16, 24, planes, {&H280006, "US", US(1)}))
-        SaveImage(Path.Combine(folder, "b.png"), 200, 150, Color.White, ImageFormat.Png)
-        File.WriteAllText(Path.Combine(folder, "notes.txt"), "")
+        WriteDicom(Path.Combine(Folder, "a.dcm"), False, DicomImage("20240118", "RGB1", "RGB", 8, 16, 24, planes, {&H280006, "US", US(1)}))
+        SaveImage(Path.Combine(Folder, "b.png"), 200, 150, Color.White, ImageFormat.Png)
+        File.WriteAllText(Path.Combine(Folder, "notes.txt"), "")
         Dim f3 As New Form3
         f3.Show()
-        Answer(OpenFile(Path.Combine(folder, "b.png")))
+        Answer(OpenFile(Path.Combine(Folder, "b.png")))
         f3.Button2.PerformClick()
         Return f3
     End Function
@@ -46,11 +48,10 @@ Public Class EditorTests
 
     <Fact>
     Public Sub FolderListsItsImagesAndMakesTheOutputFolders()
-        Dim d As String = Nothing
-        Dim f3 = Listed(d)
+        Dim f3 = Listed()
         Assert.Equal({"a.dcm", "b.png"}, f3.ListView1.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(1).Text).OrderBy(Function(n) n))
-        Assert.All(f3.ListView1.Items.Cast(Of ListViewItem), Sub(i) Assert.Equal(d, Path.GetFullPath(i.SubItems(2).Text)))
-        Assert.True(Directory.Exists(Path.Combine(d, "NewDCM")) AndAlso Directory.Exists(Path.Combine(d, "NewJPG")))
+        Assert.All(f3.ListView1.Items.Cast(Of ListViewItem), Sub(i) Assert.Equal(Folder, Path.GetFullPath(i.SubItems(2).Text)))
+        Assert.True(Directory.Exists(Path.Combine(Folder, "NewDCM")) AndAlso Directory.Exists(Path.Combine(Folder, "NewJPG")))
         Answer(OpenFile(Nothing))
         f3.Button2.PerformClick()
         Assert.Equal(0, f3.ListView1.Items.Count)
@@ -58,8 +59,7 @@ Public Class EditorTests
 
     <Fact>
     Public Sub ShowDisplaysTheSelectedFile()
-        Dim d As String = Nothing
-        Dim f3 = Listed(d)
+        Dim f3 = Listed()
         ShowItem(f3, "a.dcm")
         Assert.Equal(New Size(24, 16), f3.PictureBox1.Size)
         Assert.Equal(Color.FromArgb(200, 50, 10).ToArgb(), CType(f3.PictureBox1.Image, Bitmap).GetPixel(5, 2).ToArgb())
@@ -80,8 +80,7 @@ Public Class EditorTests
 
     <Fact>
     Public Sub DragMarksTheCheckedAreaAndItsButtonClearsIt()
-        Dim d As String = Nothing
-        Dim f3 = Listed(d)
+        Dim f3 = Listed()
         ShowItem(f3, "b.png")
         ' Each area: its radio button, its four corner boxes and its clear button.
         Dim areas = {(1, 9, 7), (2, 13, 8), (3, 17, 9), (4, 21, 10), (8, 25, 11), (5, 29, 12), (6, 33, 13), (7, 38, 17)}
@@ -109,8 +108,7 @@ Public Class EditorTests
 
     <Fact>
     Public Sub StampDrawsEachCompleteArea()
-        Dim d As String = Nothing
-        Dim f3 = Listed(d)
+        Dim f3 = Listed()
         ShowItem(f3, "b.png")
         f3.TextBox9.Text = "20" : f3.TextBox10.Text = "20" : f3.TextBox11.Text = "120" : f3.TextBox12.Text = "60"
         f3.TextBox1.Text = "AB"
@@ -133,8 +131,7 @@ Public Class EditorTests
 
     <Fact>
     Public Sub ConvertWritesImagesAndNewDicomFiles()
-        Dim d As String = Nothing
-        Dim f3 = Listed(d)
+        Dim f3 = Listed()
         f3.TextBox9.Text = "1" : f3.TextBox10.Text = "1" : f3.TextBox11.Text = "20" : f3.TextBox12.Text = "14"
         f3.ComboBox3.Text = "青"
         f3.TextBox2.Text = "PID42"
@@ -146,7 +143,7 @@ Public Class EditorTests
             Assert.Equal("変換終了", Messages.Last())
             ' A DICOM file's name takes the format's extension; an image keeps its name.
             For Each name In {"a." & ext, "b.png"}
-                Using img = LoadImage(Path.Combine(d, "NewJPG", name))
+                Using img = LoadImage(Path.Combine(Folder, "NewJPG", name))
                     Assert.Equal(If(name = "b.png", New Size(200, 150), New Size(24, 16)), img.Size)
                     Assert.Equal(ext, New ImageFormatConverter().ConvertToString(img.RawFormat).ToLower().Replace("jpeg", "jpg"))
                     Dim c = img.GetPixel(16, 12)
@@ -154,13 +151,13 @@ Public Class EditorTests
                 End Using
             Next
         Next
-        Assert.Equal({"a.dcm"}, Directory.GetFiles(Path.Combine(d, "NewDCM")).Select(Function(f) Path.GetFileName(f)))
+        Assert.Equal({"a.dcm"}, Directory.GetFiles(Path.Combine(Folder, "NewDCM")).Select(Function(f) Path.GetFileName(f)))
 
         ' The new file read back by the program's own reader.
-        f3.ConvDcmToBmp(Path.Combine(d, "NewDCM", "a.dcm"), "a.dcm")
+        f3.ConvDcmToBmp(Path.Combine(Folder, "NewDCM", "a.dcm"), "a.dcm")
         Dim t = Tags(f3)
         Assert.Equal({"16", "24", "PID42", "YAMADA TARO", "OT", "20240118"}, {t("00280010"), t("00280011"), t("00100020"), t("00100010"), t("00080060"), t("00080020")})
-        Using back = LoadImage("C:\meldaria\temp\RGB.bmp"), saved = LoadImage(Path.Combine(d, "NewJPG", "a.bmp"))
+        Using back = LoadImage("C:\meldaria\temp\RGB.bmp"), saved = LoadImage(Path.Combine(Folder, "NewJPG", "a.bmp"))
             For x = 0 To 23 : For y = 0 To 15
                     Assert.Equal(saved.GetPixel(x, y).ToArgb(), back.GetPixel(x, y).ToArgb())
                 Next : Next
@@ -169,8 +166,7 @@ Public Class EditorTests
 
     <Fact>
     Public Sub ThumbnailListsAndPanelSizes()
-        Dim d As String = Nothing
-        Dim f3 = Listed(d)
+        Dim f3 = Listed()
         f3.Button15.PerformClick()
         Assert.False(f3.PictureBox2.Visible)
         f3.Button15.PerformClick()

@@ -127,6 +127,12 @@ Public Module Helpers
                End Sub
     End Function
 
+    ' The main window's Open (Button2), its dialog answered with a file or cancelled with Nothing.
+    Public Sub OpenWith(m As TestMain, fileName As String)
+        Answer(OpenFile(fileName))
+        m.Button2.PerformClick()
+    End Sub
+
     ' A FolderBrowserDialog answered with a folder.
     Public Function ChooseFolder(folder As String) As Action(Of Form)
         Return Sub(f)

@@ -28,8 +28,7 @@ Public Class ImportTests
     Public Sub OpenImportsTheChosenFolder()
         Dim m = Behind()
         Dim d = MixedFolder()
-        Answer(OpenFile(Path.Combine(d, "m8.dcm")))
-        m.Button2.PerformClick()
+        OpenWith(m, Path.Combine(d, "m8.dcm"))
 
         Assert.Equal("1", m.TextBox1.Text)
         Assert.Equal("6", m.TextBox2.Text)
@@ -71,14 +70,12 @@ Public Class ImportTests
         Assert.Equal(If(first.Extension = ".bmp", 1, 0), m.ListView2.Items.Cast(Of ListViewItem).Count(Function(i) i.Text.StartsWith("(00280010) ")))
 
         ' A cancelled dialog changes nothing; a folder with no image gives 0 and 0.
-        Answer(OpenFile(Nothing))
-        m.Button2.PerformClick()
+        OpenWith(m, Nothing)
         Assert.Equal(6, ImageFiles().Length)
         Assert.Equal("1", m.TextBox1.Text)
         Dim empty = NewFolder("empty")
         File.WriteAllText(Path.Combine(empty, "notes.txt"), "")
-        Answer(OpenFile(Path.Combine(empty, "notes.txt")))
-        m.Button2.PerformClick()
+        OpenWith(m, Path.Combine(empty, "notes.txt"))
         Assert.Equal({"0", "0"}, {m.TextBox1.Text, m.TextBox2.Text})
         Assert.Empty(ImageFiles())
     End Sub
@@ -111,8 +108,7 @@ Public Class ImportTests
         For i = 1 To count
             SaveImage(Path.Combine(d, "p" & i & ".png"), i * 5, 30, Color.FromArgb(i * 30, 0, 0), ImageFormat.Png)
         Next
-        Answer(OpenFile(Path.Combine(d, "p1.png")))
-        m.Button2.PerformClick()
+        OpenWith(m, Path.Combine(d, "p1.png"))
         Return ImageFiles().Select(Function(f) CInt(f.Name.Substring(1, 1)) * 5).ToArray()
     End Function
 
@@ -188,8 +184,7 @@ Public Class ImportTests
             End Using
             b.Save(Path.Combine(d, "big.png"), ImageFormat.Png)
         End Using
-        Answer(OpenFile(Path.Combine(d, "big.png")))
-        m.Button2.PerformClick()
+        OpenWith(m, Path.Combine(d, "big.png"))
         Dim ratio = m.PictureBox1.Width / 1200
         For Each p In New Object()() {New Object() {300, Color.Red}, New Object() {900, Color.Blue}}
             Dim x = CInt(CInt(p(0)) * ratio), y = CInt(400 * ratio)

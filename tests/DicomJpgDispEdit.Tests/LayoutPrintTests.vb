@@ -13,8 +13,7 @@ Public Class LayoutPrintTests
         For i = 0 To colours.Length - 1
             SaveImage(Path.Combine(d, "c" & i & ".png"), 160, 120, colours(i), ImageFormat.Png)
         Next
-        Answer(OpenFile(Path.Combine(d, "c0.png")))
-        m.Button2.PerformClick()
+        OpenWith(m, Path.Combine(d, "c0.png"))
         Return m
     End Function
 
@@ -35,8 +34,7 @@ Public Class LayoutPrintTests
             For x = 0 To 399 : For y = 0 To 249 : b.SetPixel(x, y, Color.FromArgb(x Mod 256, y, 0)) : Next : Next
             b.Save(Path.Combine(d, "ramp.png"), ImageFormat.Png)
         End Using
-        Answer(OpenFile(Path.Combine(d, "ramp.png")))
-        m.Button2.PerformClick()
+        OpenWith(m, Path.Combine(d, "ramp.png"))
         m.RadioButton2.Checked = True
         Dim ratio = CSng(Field(m, "gsngRatioP1"))
         Dim src = Function(v As Integer) CInt(v / ratio)
