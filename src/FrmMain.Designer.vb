@@ -493,6 +493,7 @@ Partial Class FrmMain
         Me.Panel1.Size = New System.Drawing.Size(300, 550)
         Me.Panel1.Name = "Panel1"
         Me.Panel1.TabIndex = 42
+        Me.Panel1.Visible = False
         '
         'PictureBox10
         '

@@ -62,6 +62,7 @@ Public Class LayoutPrintTests
     <Fact>
     Public Sub RightClickPlacesTheImageAndCopiesItsFile()
         Dim m = Imported(Color.Red, Color.Blue)
+        m.Button17.PerformClick()
         Invoke(m, "PictureBox1_MouseUp", m.PictureBox1, Mouse(MouseButtons.Right, 5, 5))
         Dim slot = Slots(m)
         Assert.Equal(New Size(160, 120), slot(8).Image.Size)
@@ -100,6 +101,7 @@ Public Class LayoutPrintTests
     Public Sub PrintPutsTheSlotsAtTheirPlaces()
         Dim colours = {Color.Red, Color.Lime, Color.Blue, Color.Yellow, Color.Magenta, Color.Cyan, Color.Orange, Color.Black}
         Dim m = Imported(colours)
+        m.Button17.PerformClick()
         Dim order = New DirectoryInfo(Work).GetFiles().Select(Function(f) colours(CInt(f.Name.Substring(1, 1)))).ToArray()
         For i = 1 To 8
             Invoke(m, "PictureBox1_MouseUp", m.PictureBox1, Mouse(MouseButtons.Right, 5, 5))
@@ -157,7 +159,6 @@ Public Class LayoutPrintTests
     <Fact>
     Public Sub SelectionAndWorkingImagesAreSaved()
         Dim m = Imported(Color.Red, Color.Blue)
-        m.Button17.PerformClick()
         Assert.False(m.Panel1.Visible)
         m.Button17.PerformClick()
         Assert.True(m.Panel1.Visible AndAlso Directory.Exists(Selection.Replace("\", "/")))
@@ -174,6 +175,8 @@ Public Class LayoutPrintTests
 
         m.Button16.PerformClick()
         Assert.Empty(New DirectoryInfo(Selection).GetFiles())
+        m.Button17.PerformClick()
+        Assert.False(m.Panel1.Visible)
 
         m.Button11.PerformClick()
         answering.Stop()
