@@ -105,6 +105,8 @@ Partial Public Class Form3
                         Rcount = Rcount + 1
                     End With
                     pdatposi = pd + 8
+                    '明示的VR(OW/OB)ではVRと予約2バイトと長さ4バイトの後から画素
+                    If Chr(pbyte(4)) & Chr(pbyte(3)) = "OW" OrElse Chr(pbyte(4)) & Chr(pbyte(3)) = "OB" Then pdatposi = pd + 12
                     Exit For
                 End If
                 vr = Chr(pbyte(4)) & Chr(pbyte(3))
@@ -117,13 +119,11 @@ Partial Public Class Form3
                 vr = "IS" OrElse _
                 vr = "LO" OrElse _
                 vr = "LT" OrElse _
-                vr = "OF" OrElse _
                 vr = "PN" OrElse _
                 vr = "SH" OrElse _
                 vr = "ST" OrElse _
                 vr = "TM" OrElse _
                 vr = "UI" OrElse _
-                vr = "UT" OrElse _
                 vr = "UL" OrElse _
                 vr = "US" OrElse _
                 vr = "AT" OrElse _
@@ -133,7 +133,7 @@ Partial Public Class Form3
                 vr = "SS" Then
                     pixcel = pbyte(1) * 256 + pbyte(2)
                 Else
-                    If vr = "OW" OrElse vr = "OB" OrElse vr = "SQ" OrElse vr = "UN" Then
+                    If vr = "OW" OrElse vr = "OB" OrElse vr = "SQ" OrElse vr = "UN" OrElse vr = "OF" OrElse vr = "UT" Then
                         If pd + 12 > UBound(b) Then Exit For
                         pbyte(5) = b(pd + 12)
                         pbyte(6) = b(pd + 11)
@@ -141,7 +141,7 @@ Partial Public Class Form3
                         pbyte(8) = b(pd + 9)
                         If pbyte(5) = &HFF And pbyte(6) = &HFF And pbyte(7) = &HFF And pbyte(8) = &HFF Then
                             pixcel = 0
-                            pd = pd + 2 + 2 + 4 + pixcel
+                            pd = pd + 2 + 2
                         Else
                             pixcel = pbyte(5) * 256 * 256 * 256 + pbyte(6) * 256 * 256 + pbyte(7) * 256 + pbyte(8)
                             pd = pd + 2 + 2
@@ -198,6 +198,7 @@ Partial Public Class Form3
                                             vv1 = vv1 + 1
                                         End If
                                     Next j1
+                                    If vv1 > 1 Then liList(vv1) = pixcel + 1 '最後の区切りの後の文字列の終わり
                                     pValue = ""
                                     If liList(1) = 0 Then
                                         Dim vv2 As String = ""
@@ -360,7 +361,7 @@ Partial Public Class Form3
         Pa(5) = Int(yokobox / 256 / 256 / 256)
         Pa(4) = Int(yokobox / 256 / 256 - Pa(5) * 256)
         k = Pa(4) : t = Pa(5)
-        urabox = (yokobox - t * 256 * 256 * 256 - k * 256 * 256) / 256
+        urabox = (yokobox - t * 256 * 256 * 256 - k * 256 * 256) \ 256
         Pa(3) = urabox
         Pa(2) = yokobox Mod 256
         'FILE SIZ END
@@ -418,7 +419,7 @@ Partial Public Class Form3
         Pa(36) = Int(yokobox / 256 / 256 - Pa(37) * 256)
         'gazousurogas_ ijyou
         k = Pa(36) : t = Pa(37)
-        urabox = (yokobox - t * 256 * 256 * 256 - k * 256 * 256) / 256
+        urabox = (yokobox - t * 256 * 256 * 256 - k * 256 * 256) \ 256
         Pa(35) = urabox
         Pa(34) = yokobox Mod 256
         Pa(38) = 0
@@ -523,10 +524,10 @@ Partial Public Class Form3
                     abcd1 = b(syomen + 1)
                     abcd2 = b(syomen + 2)
                     abcd = CLng(abcd2) * 256 + CLng(abcd1)
-                    abcd = pybaia * abcd + pyobi
-                    If abcd > 32768 Then
-                        abcd = abcd - (65536) + 1
+                    If abcd >= 32768 Then
+                        abcd = abcd - (65536)
                     End If
+                    abcd = pybaia * abcd + pyobi
                     abcd = (abcd - pWidCenter + pWidWidth / 2) * 255 / pWidWidth
                     If abcd <= 0 Then
                         abcd = 0

@@ -98,12 +98,13 @@ Partial Public Class Form3
         Me.PictureBox3.SizeMode = PictureBoxSizeMode.AutoSize
 
         ' ファイルを読み込み,Streamを作成（注意：これはFileAccess.Writeだと例外が発生する）
-        fs = New FileStream(strfileName, FileMode.Open)
+        fs = New FileStream(strfileName, FileMode.Open, FileAccess.Read)
+        ' Imageが使い続けるStreamはメモリに写し、ファイルは読み込みの成否によらず閉じる
+        Dim ms As New MemoryStream(New BinaryReader(fs).ReadBytes(fs.Length))
+        fs.Close()
 
         ' Fileからイメージをロードする
-        Me.PictureBox3.Image = Image.FromStream(fs)
-
-        fs.Close()
+        Me.PictureBox3.Image = Image.FromStream(ms)
 
     End Sub
     Private Sub Button15_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button15.Click
@@ -149,6 +150,7 @@ Partial Public Class Form3
         End If
         With PictureBox2
             .SizeMode = PictureBoxSizeMode.StretchImage
+            If Not .Image Is Nothing Then .Image.Dispose()
             ' ここのbit数が重要！！
             .Image = New Bitmap(.Width, .Height)
             g = Graphics.FromImage(.Image)
@@ -159,6 +161,7 @@ Partial Public Class Form3
             End With
             g.ScaleTransform(scale, scale)
             g.DrawImage(PictureBox3.Image, 0, 0, PictureBox3.Width, PictureBox3.Height)
+            g.Dispose()
             .Refresh()
         End With
     End Sub
@@ -232,6 +235,7 @@ Partial Public Class Form3
             gr.DrawRectangle(pen1, sPos.X, sPos.Y, e_X - sPos.X, e_Y - sPos.Y)
             gr.Dispose()
         End If
+        pen1.Dispose()
     End Sub
     Private Sub PictureBox1_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox1.MouseUp
         Dim i_txtji, i_ptnji, i_pWidth, i_drawJikuLineWidth As Integer
@@ -261,6 +265,7 @@ Partial Public Class Form3
                 '元画像を保存するには、新たなBitmapを生成してコピーする必要がある
                 Dim bmp As Bitmap = CType(PictureBox1.Image, Bitmap)
                 PictureBox1.Image = New Bitmap(PictureBox1.Image)
+                bmp.Dispose()
                 ' The magenta outline is burned into the image pixels and stays until Button14
                 ' rebuilds PictureBox1 from PictureBox3.
                 Dim g As Graphics = Graphics.FromImage(PictureBox1.Image)
@@ -330,6 +335,7 @@ Partial Public Class Form3
                 End If
 
             End If
+            pen1.Dispose() : pen2.Dispose() : fnt1.Dispose() : fnt2.Dispose()
         Catch ex As Exception
         End Try
 
@@ -371,6 +377,7 @@ Partial Public Class Form3
             ' non-numeric text gives 0, which the next line raises to the 6 point minimum.
             f_strVal1 = Val("" & ComboBox2.Text & "")
             If f_strVal1 <= 6 Then f_strVal1 = 6
+            fnt1.Dispose()
             fnt1 = New Font("ＭＳ ゴシック", f_strVal1)
 
             ' "01" means fill the area background with p_brush. An unlisted or empty background
@@ -422,6 +429,7 @@ Partial Public Class Form3
 
             Dim bmp As Bitmap = CType(PictureBox1.Image, Bitmap)
             PictureBox1.Image = New Bitmap(PictureBox1.Image)
+            bmp.Dispose()
             Dim g As Graphics = Graphics.FromImage(PictureBox1.Image)
 
             g_rect(1) = Val("" & TextBox9.Text & "")
@@ -559,10 +567,11 @@ Partial Public Class Form3
             End If
 
             PictureBox1.Refresh()
-            fnt1.Dispose()
             g.Dispose()
 
         Catch ex As Exception
+        Finally
+            fnt1.Dispose() : fnt2.Dispose() : pen1.Dispose() : pen2.Dispose()
         End Try
     End Sub
     ''' <summary>
@@ -596,6 +605,7 @@ Partial Public Class Form3
         scale = 1
         With PictureBox1
             .SizeMode = PictureBoxSizeMode.StretchImage
+            If Not .Image Is Nothing Then .Image.Dispose()
             ' ここのbit数が重要！！
             .Image = New Bitmap(.Width, .Height)
             g = Graphics.FromImage(.Image)
@@ -606,6 +616,7 @@ Partial Public Class Form3
             End With
             g.ScaleTransform(scale, scale)
             g.DrawImage(PictureBox3.Image, 0, 0, PictureBox3.Width, PictureBox3.Height)
+            g.Dispose()
             .Refresh()
         End With
     End Sub

@@ -122,7 +122,8 @@ Partial Public Class Form3
                     mstrConvFile(5) = ListView1.Items(Idx).SubItems(2).Text & "\NewDCM\" & ListView1.Items(Idx).SubItems(1).Text
                     RGB2DCMImage(JpgFileName, mstrStnam, mstrDate, mstrPid, mstrFileCnt, mstrDbrth, mstrHp, mstrSn, mstrFn, mstrTantou, mstrSex, mstrConvFile(5))
 
-                ' Plain images are only re-saved. No DICOM file is written for them.
+                ' Plain images are only re-saved, under the chosen format's extension. No DICOM file
+                ' is written for them.
                 Case "jpg", "JPG", "bmp", "BMP", "png", "PNG"
                     DrawImage(mstrConvFile(1))
                     Pic3ToPic1()
@@ -130,8 +131,8 @@ Partial Public Class Form3
                     mstrConvFile(2) = ListView1.Items(Idx).SubItems(1).Text & ""
                     Select Case mstrCnvExtension
                         Case "jpg"
-                            mstrConvFile(2) = Replace(mstrConvFile(2), ".DCM", ".jpg")
-                            mstrConvFile(2) = Replace(mstrConvFile(2), ".dcm", ".jpg")
+                            mstrConvFile(2) = Replace(mstrConvFile(2), "." & UCase(mstrExtenction), ".jpg")
+                            mstrConvFile(2) = Replace(mstrConvFile(2), "." & LCase(mstrExtenction), ".jpg")
                             DspFile = ListView1.Items(Idx).SubItems(2).Text & "\NewJPG\" & mstrConvFile(2)
                             With PictureBox1
                                 If Not (.Image Is Nothing) Then
@@ -139,8 +140,8 @@ Partial Public Class Form3
                                 End If
                             End With
                         Case "bmp"
-                            mstrConvFile(2) = Replace(mstrConvFile(2), ".DCM", ".bmp")
-                            mstrConvFile(2) = Replace(mstrConvFile(2), ".dcm", ".bmp")
+                            mstrConvFile(2) = Replace(mstrConvFile(2), "." & UCase(mstrExtenction), ".bmp")
+                            mstrConvFile(2) = Replace(mstrConvFile(2), "." & LCase(mstrExtenction), ".bmp")
                             DspFile = ListView1.Items(Idx).SubItems(2).Text & "\NewJPG\" & mstrConvFile(2)
                             With PictureBox1
                                 If Not (.Image Is Nothing) Then
@@ -148,8 +149,8 @@ Partial Public Class Form3
                                 End If
                             End With
                         Case "png"
-                            mstrConvFile(2) = Replace(mstrConvFile(2), ".DCM", ".png")
-                            mstrConvFile(2) = Replace(mstrConvFile(2), ".dcm", ".png")
+                            mstrConvFile(2) = Replace(mstrConvFile(2), "." & UCase(mstrExtenction), ".png")
+                            mstrConvFile(2) = Replace(mstrConvFile(2), "." & LCase(mstrExtenction), ".png")
                             DspFile = ListView1.Items(Idx).SubItems(2).Text & "\NewJPG\" & mstrConvFile(2)
                             With PictureBox1
                                 If Not (.Image Is Nothing) Then

@@ -544,6 +544,8 @@ Partial Public Class Form3
 
         ' File number 1 is fixed, so this fails if number 1 is already open elsewhere in the
         ' program.
+        'Binaryモードは切り詰めないので、前の（長い）ファイルの残りが後ろに残らないよう先に消す
+        System.IO.File.Delete(FileName)
         FileOpen(1, FileName, OpenMode.Binary, OpenAccess.Write)
         FilePut(1, gAddByte)
         FileClose(1)

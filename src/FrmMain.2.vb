@@ -140,19 +140,21 @@ Partial Public Class FrmMain
                 If elestr = "7FE00010" Then
                     meisai = "(" & GetRightString("00" & Hex(inp(pt + 2)), 2) & GetRightString("00" & Hex(inp(pt + 1)), 2) & "," & GetRightString("00" & Hex(inp(pt + 4)), 2) & GetRightString("00" & Hex(inp(pt + 3)), 2) & "):" & GetVR(elestr) & ":" & elelen & "  ppoint:" & pt + 8
                     ppoint = pt + 8
+                    '明示的VR(OW/OB)ではVRと予約2バイトと長さ4バイトの後から画素
+                    If Chr(AE1(4)) & Chr(AE1(3)) = "OW" Or Chr(AE1(4)) & Chr(AE1(3)) = "OB" Then ppoint = pt + 12
                     Exit For
                 End If
                 Select Case Chr(AE1(4)) & Chr(AE1(3))
-                    Case "AE", "AS", "CS", "DA", "DS", "DT", "IS", "LO", "LT", "OF", "PN", "SH", "ST", "TM", "UI", "UT", "UL", "US", "AT", "FL", "FD", "SL", "SS"
+                    Case "AE", "AS", "CS", "DA", "DS", "DT", "IS", "LO", "LT", "PN", "SH", "ST", "TM", "UI", "UL", "US", "AT", "FL", "FD", "SL", "SS"
                         elelen = CLng(AE1(1)) * 256 + CLng(AE1(2))
-                    Case "OW", "OB", "SQ", "UN"
+                    Case "OW", "OB", "SQ", "UN", "OF", "UT"
                         AE1(5) = inp(pt + 12)
                         AE1(6) = inp(pt + 11)
                         AE1(7) = inp(pt + 10)
                         AE1(8) = inp(pt + 9)
                         If AE1(5) = &HFF And AE1(6) = &HFF And AE1(7) = &HFF And AE1(8) = &HFF Then
                             elelen = 0
-                            pt = pt + 2 + 2 + 4 + elelen
+                            pt = pt + 2 + 2
                             GoTo skip
                         End If
                         elelen = CLng(AE1(5)) * 256 * 256 * 256 + CLng(AE1(6)) * 256 * 256 + CLng(AE1(7)) * 256 + CLng(AE1(8))
@@ -198,6 +200,7 @@ skip:
                                                 p = p + 1
                                             End If
                                         Next k
+                                        If p > 1 Then index1(p) = elelen + 1 '最後の区切りの後の文字列の終わり
 
                                         vatai = ""
 
@@ -355,7 +358,7 @@ skip:
         hdrarr(4) = Int(hpoint1 / 256 / 256 - hdrarr(5) * 256)
         lint1 = hdrarr(4)
         hint1 = hdrarr(5)
-        vchar = (hpoint1 - (hint1 * 256 * 256 * 256) - (lint1 * 256 * 256)) / 256
+        vchar = (hpoint1 - (hint1 * 256 * 256 * 256) - (lint1 * 256 * 256)) \ 256
         hdrarr(3) = vchar
         hdrarr(2) = hpoint1 Mod 256
         hdrarr(6) = 0
@@ -396,7 +399,7 @@ skip:
         hdrarr(36) = Int(hpoint1 / 256 / 256 - hdrarr(37) * 256)
         lint1 = hdrarr(36)
         hint1 = hdrarr(37)
-        vchar = (hpoint1 - (hint1 * 256 * 256 * 256) - (lint1 * 256 * 256)) / 256
+        vchar = (hpoint1 - (hint1 * 256 * 256 * 256) - (lint1 * 256 * 256)) \ 256
         hdrarr(35) = vchar
         hdrarr(34) = hpoint1 Mod 256
 
@@ -560,13 +563,13 @@ skip:
                     bpsize = inp(dp + 2)
                     sintenti1 = CLng(bpsize) * 256 + CLng(bppix)
 
-                    sintenti1 = (vpixel * sintenti1) + sintercept
+                    If sintenti1 >= 32768 Then
 
-                    If sintenti1 > 32768 Then
-
-                        sintenti1 = sintenti1 - 65536 + 1
+                        sintenti1 = sintenti1 - 65536
 
                     End If
+
+                    sintenti1 = (vpixel * sintenti1) + sintercept
 
                     sintenti1 = ((sintenti1 - sclevel1 + (scwidth1 / 2)) * 255) / scwidth1
 

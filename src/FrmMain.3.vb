@@ -40,9 +40,13 @@ Partial Public Class FrmMain
         strPathFile = pfileName
         If Len(strPathFile) = 0 Then Exit Sub
         PictureBox2.SizeMode = PictureBoxSizeMode.AutoSize
-        fs = New FileStream(strPathFile, FileMode.Open)
-        PictureBox2.Image = Image.FromStream(fs)
+        '読み取り専用で開き、Imageが使い続けるStreamはメモリに写してファイルは閉じる
+        fs = New FileStream(strPathFile, FileMode.Open, FileAccess.Read)
+        Dim ms As New MemoryStream(New BinaryReader(fs).ReadBytes(fs.Length))
         fs.Close()
+        Dim imgOld As Image = PictureBox2.Image
+        PictureBox2.Image = Image.FromStream(ms)
+        If Not imgOld Is Nothing Then imgOld.Dispose()
     End Sub
     Public Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
         Dim yosumi As Integer
@@ -488,6 +492,7 @@ Partial Public Class FrmMain
             ' Works on a copy of the source image, which is disposed once drawing is done.
             Dim bm As New Bitmap(PictureBox2.Image)
             With PictureBox9
+                If Not .Image Is Nothing Then .Image.Dispose()
                 .Image = New Bitmap(512, 512)
                 .SizeMode = PictureBoxSizeMode.AutoSize
                 Dim g As Graphics = Graphics.FromImage(.Image)
@@ -696,6 +701,7 @@ Partial Public Class FrmMain
             ' exactly in the bitmap sized above.
             g.ScaleTransform(sngRatio, sngRatio)
             g.DrawImage(PictureBox2.Image, 0, 0, PictureBox2.Width, PictureBox2.Height)
+            g.Dispose()
             .Refresh()
         End With
     End Sub

@@ -318,9 +318,13 @@ Partial Public Class FrmMain
         PictureBox6.SizeMode = PictureBoxSizeMode.AutoSize
         ' SizeMode is set before the image, so PictureBox6 takes the source's pixel size, which
         ' DispPic6toPic3 uses as the source size. FileMode.Open throws if the file is gone.
-        Dim stm As New FileStream(strFilePath, FileMode.Open)
-        PictureBox6.Image = Image.FromStream(stm)
+        '読み取り専用で開き、Imageが使い続けるStreamはメモリに写してファイルは閉じる
+        Dim stm As New FileStream(strFilePath, FileMode.Open, FileAccess.Read)
+        Dim ms As New MemoryStream(New BinaryReader(stm).ReadBytes(stm.Length))
         stm.Close()
+        Dim imgOld As Image = PictureBox6.Image
+        PictureBox6.Image = Image.FromStream(ms)
+        If Not imgOld Is Nothing Then imgOld.Dispose()
     End Sub
 
     '' DispOneImagePic7
@@ -333,9 +337,12 @@ Partial Public Class FrmMain
 
         'JPEG画像を$JpegPath$表示'
         PictureBox7.SizeMode = PictureBoxSizeMode.AutoSize
-        Dim stm As New FileStream(strFilePath, FileMode.Open)
-        PictureBox7.Image = Image.FromStream(stm)
+        Dim stm As New FileStream(strFilePath, FileMode.Open, FileAccess.Read)
+        Dim ms As New MemoryStream(New BinaryReader(stm).ReadBytes(stm.Length))
         stm.Close()
+        Dim imgOld As Image = PictureBox7.Image
+        PictureBox7.Image = Image.FromStream(ms)
+        If Not imgOld Is Nothing Then imgOld.Dispose()
     End Sub
 
     '' DispOneImagePic8
@@ -348,9 +355,12 @@ Partial Public Class FrmMain
 
         'JPEG画像を$JpegPath$表示'
         PictureBox8.SizeMode = PictureBoxSizeMode.AutoSize
-        Dim stm As New FileStream(strFilePath, FileMode.Open)
-        PictureBox8.Image = Image.FromStream(stm)
+        Dim stm As New FileStream(strFilePath, FileMode.Open, FileAccess.Read)
+        Dim ms As New MemoryStream(New BinaryReader(stm).ReadBytes(stm.Length))
         stm.Close()
+        Dim imgOld As Image = PictureBox8.Image
+        PictureBox8.Image = Image.FromStream(ms)
+        If Not imgOld Is Nothing Then imgOld.Dispose()
     End Sub
 
     '' 拡大表示関数
@@ -404,6 +414,7 @@ Partial Public Class FrmMain
             ' 600 at 0.5 fills 500 by 300.
             g.ScaleTransform(sngHH, sngHH)
             g.DrawImage(PictureBox6.Image, 0, 0, PictureBox6.Width, PictureBox6.Height)
+            g.Dispose()
 
             '再表示'
             .Refresh()
@@ -453,6 +464,7 @@ Partial Public Class FrmMain
             End With
             g.ScaleTransform(sngHH, sngHH)
             g.DrawImage(PictureBox7.Image, 0, 0, PictureBox7.Width, PictureBox7.Height)
+            g.Dispose()
 
             '再表示'
             .Refresh()
@@ -503,6 +515,7 @@ Partial Public Class FrmMain
             End With
             g.ScaleTransform(sngHH, sngHH)
             g.DrawImage(PictureBox8.Image, 0, 0, PictureBox8.Width, PictureBox8.Height)
+            g.Dispose()
 
             '再表示'
             .Refresh()
@@ -552,6 +565,7 @@ Partial Public Class FrmMain
                 ' transparent pixels.
                 BitM = New Bitmap(PictureBox6.Image)
                 With PictureBox9
+                    If Not .Image Is Nothing Then .Image.Dispose()
                     .Image = New Bitmap(512, 512)                    '表示用イメージの生成'
                     .SizeMode = PictureBoxSizeMode.AutoSize
                     Gcc = Graphics.FromImage(.Image)
@@ -640,6 +654,7 @@ Partial Public Class FrmMain
 
                 BitM = New Bitmap(PictureBox7.Image)
                 With PictureBox9
+                    If Not .Image Is Nothing Then .Image.Dispose()
                     .Image = New Bitmap(512, 512)                    '表示用イメージの生成'
                     .SizeMode = PictureBoxSizeMode.AutoSize
                     Gcc = Graphics.FromImage(.Image)
@@ -718,6 +733,7 @@ Partial Public Class FrmMain
 
                 BitM = New Bitmap(PictureBox8.Image)
                 With PictureBox9
+                    If Not .Image Is Nothing Then .Image.Dispose()
                     .Image = New Bitmap(512, 512)                    '表示用イメージの生成'
                     .SizeMode = PictureBoxSizeMode.AutoSize
                     Gcc = Graphics.FromImage(.Image)

@@ -7,12 +7,13 @@ Public Class EditorTests
 
     Private Shared ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "djde", "editor")
 
-    ' Folder with an RGB DICOM (planar 1), a PNG and a text file, listed in a shown editor.
+    ' Folder with an RGB DICOM (planar 1, long-length elements before its image tags), a PNG and a
+    ' text file, listed in a shown editor.
     Private Shared Function Listed() As Form3
         Behind()
         NewFolder("editor")
         Dim planes = Enumerable.Repeat(CByte(200), 384).Concat(Enumerable.Repeat(CByte(50), 384)).Concat(Enumerable.Repeat(CByte(10), 384)).ToArray()
-        WriteDicom(Path.Combine(Folder, "a.dcm"), False, DicomImage("20240118", "RGB1", "RGB", 8, 16, 24, planes, {&H280006, "US", US(1)}))
+        WriteDicom(Path.Combine(Folder, "a.dcm"), False, DicomImage("20240118", "RGB1", "RGB", 8, 16, 24, planes, {&H280006, "US", US(1)}, LongLengthElements(0), LongLengthElements(1)))
         SaveImage(Path.Combine(Folder, "b.png"), 200, 150, Color.White, ImageFormat.Png)
         File.WriteAllText(Path.Combine(Folder, "notes.txt"), "")
         Dim f3 As New Form3
@@ -62,15 +63,26 @@ Public Class EditorTests
         Dim f3 = Listed()
         ShowItem(f3, "a.dcm")
         Assert.Equal(New Size(24, 16), f3.PictureBox1.Size)
-        Assert.Equal(Color.FromArgb(200, 50, 10).ToArgb(), CType(f3.PictureBox1.Image, Bitmap).GetPixel(5, 2).ToArgb())
+        Assert.Equal(Color.FromArgb(200, 50, 10).ToArgb(), CType(f3.PictureBox1.Image, Bitmap).GetPixel(0, 0).ToArgb())
         Assert.NotNull(f3.PictureBox2.Image)
         Dim t = Tags(f3)
         Assert.Equal("RGB1", t("00100010"))
         Assert.Equal("Patient's Name", f3.ListView2.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "00100010").SubItems(1).Text)
         Assert.Equal("OT", f3.ComboBox1.Text)
         Assert.Equal(New Date(2024, 1, 18), f3.DateTimePicker1.Value.Date)
+        AssertBmpSizes("C:\meldaria\temp\RGB.bmp")
+        ' A grey image whose BMP image size (144) has a low byte of 128 or more; the temp folder is
+        ' cleared first, as the buttons do.
+        Dim grey = Path.Combine(NewFolder("grey"), "m8.dcm")
+        WriteDicom(grey, False, DicomImage("20240116", "M8", "MONOCHROME2", 8, 6, 5, New Byte(29) {}))
+        f3.DeleteFiles("C:\meldaria\temp")
+        f3.ConvDcmToBmp(grey, "m8.dcm")
+        AssertBmpSizes("C:\meldaria\temp\RGB.bmp")
 
-        ShowItem(f3, "b.png")
+        ' An image another program holds open for reading is still shown.
+        Using held As New FileStream(Path.Combine(Folder, "b.png"), FileMode.Open, FileAccess.Read, FileShare.Read)
+            ShowItem(f3, "b.png")
+        End Using
         Assert.Equal(New Size(200, 150), f3.PictureBox1.Size)
         Assert.Equal(0, f3.ListView2.Items.Count)
         Dim before = f3.PictureBox1.Image
@@ -141,10 +153,10 @@ Public Class EditorTests
             Answer()
             f3.Button6.PerformClick()
             Assert.Equal("変換終了", Messages.Last())
-            ' A DICOM file's name takes the format's extension; an image keeps its name.
-            For Each name In {"a." & ext, "b.png"}
+            ' Each file's name takes the format's extension.
+            For Each name In {"a." & ext, "b." & ext}
                 Using img = LoadImage(Path.Combine(Folder, "NewJPG", name))
-                    Assert.Equal(If(name = "b.png", New Size(200, 150), New Size(24, 16)), img.Size)
+                    Assert.Equal(If(name.StartsWith("b"), New Size(200, 150), New Size(24, 16)), img.Size)
                     Assert.Equal(ext, New ImageFormatConverter().ConvertToString(img.RawFormat).ToLower().Replace("jpeg", "jpg"))
                     Dim c = img.GetPixel(16, 12)
                     Assert.True(c.B > 200 AndAlso c.R < 60, ext & " " & name & " " & c.ToString())
@@ -162,6 +174,13 @@ Public Class EditorTests
                     Assert.Equal(saved.GetPixel(x, y).ToArgb(), back.GetPixel(x, y).ToArgb())
                 Next : Next
         End Using
+
+        ' A shorter name gives a shorter file, with nothing of the longer one left after it.
+        Dim longer = New FileInfo(Path.Combine(Folder, "NewDCM", "a.dcm")).Length
+        f3.TextBox3.Text = "ab"
+        Answer()
+        f3.Button6.PerformClick()
+        Assert.InRange(New FileInfo(Path.Combine(Folder, "NewDCM", "a.dcm")).Length, 1, longer - 1)
     End Sub
 
     <Fact>

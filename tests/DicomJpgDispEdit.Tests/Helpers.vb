@@ -160,6 +160,12 @@ Public Module Helpers
         End Using
     End Sub
 
+    ' The BMP header's file size and image size fields agree with the file.
+    Public Sub AssertBmpSizes(fileName As String)
+        Dim b = File.ReadAllBytes(fileName)
+        Assert.Equal({b.Length, b.Length - 54}, {BitConverter.ToInt32(b, 2), BitConverter.ToInt32(b, 34)})
+    End Sub
+
     Public Function LoadImage(fileName As String) As Bitmap
         Using s As New FileStream(fileName, FileMode.Open)
             Return New Bitmap(s)
@@ -167,7 +173,8 @@ Public Module Helpers
     End Function
 
     ' A DICOM file: elements are (tag, VR or Nothing for implicit VR, value); a String value is
-    ' text padded with a space to an even length, a Byte() value is taken as it is.
+    ' text padded with a space to an even length, a Byte() value is taken as it is. An SQ is
+    ' written with undefined length, its value being its items and delimiter.
     Public Sub WriteDicom(fileName As String, preamble As Boolean, ParamArray elements As Object()())
         Using s As New FileStream(fileName, FileMode.Create), w As New BinaryWriter(s)
             If preamble Then w.Write(New Byte(127) {}) : w.Write(Text.Encoding.ASCII.GetBytes("DICM"))
@@ -178,8 +185,8 @@ Public Module Helpers
                 w.Write(CUShort(tag >> 16)) : w.Write(CUShort(tag And &HFFFF))
                 If vr Is Nothing Then
                     w.Write(value.Length)
-                ElseIf vr = "OB" OrElse vr = "OW" Then
-                    w.Write(Text.Encoding.ASCII.GetBytes(vr)) : w.Write(CUShort(0)) : w.Write(value.Length)
+                ElseIf {"OB", "OW", "OF", "UT", "SQ"}.Contains(vr) Then
+                    w.Write(Text.Encoding.ASCII.GetBytes(vr)) : w.Write(CUShort(0)) : w.Write(If(vr = "SQ", -1, value.Length))
                 Else
                     w.Write(Text.Encoding.ASCII.GetBytes(vr)) : w.Write(CUShort(value.Length))
                 End If
@@ -192,8 +199,15 @@ Public Module Helpers
         Return BitConverter.GetBytes(CUShort(v))
     End Function
 
-    ' A small image's header elements (explicit VR) before its pixel data (implicit VR, as the
-    ' program's own readers take it).
+    ' One item of undefined length holding (0008,0100) SH "ABC", the item and sequence delimiters.
+    Public ReadOnly UndefinedLengthItems As Byte() = {&HFE, &HFF, 0, &HE0, &HFF, &HFF, &HFF, &HFF, 8, 0, 0, 1, &H53, &H48, 4, 0, &H41, &H42, &H43, &H20,
+        &HFE, &HFF, &HD, &HE0, 0, 0, 0, 0, &HFE, &HFF, &HDD, &HE0, 0, 0, 0, 0}
+
+    ' Elements that take 4-byte lengths in explicit VR, before the image tags: an undefined-length
+    ' sequence and a UT text.
+    Public ReadOnly LongLengthElements As Object()() = {New Object() {&H81140, "SQ", UndefinedLengthItems}, New Object() {&H81190, "UT", "http://host/wado"}}
+
+    ' A small image in explicit VR: its pixel data is OB for 8 bits, OW for 16.
     Public Function DicomImage(date_ As String, name As String, photometric As String, bits As Integer, rows As Integer, cols As Integer, pixels() As Byte, ParamArray extra As Object()()) As Object()()
         Dim els As New List(Of Object()) From {
             {New Object() {&H80020, "DA", date_}}, {New Object() {&H80060, "CS", "OT"}},
@@ -202,7 +216,7 @@ Public Module Helpers
             {New Object() {&H280011, "US", US(cols)}}, {New Object() {&H280100, "US", US(bits)}}}
         els.AddRange(extra)
         els.Sort(Function(a, b) CInt(a(0)).CompareTo(CInt(b(0))))
-        els.Add(New Object() {&H7FE00010, Nothing, pixels})
+        els.Add(New Object() {&H7FE00010, If(bits = 16, "OW", "OB"), pixels})
         Return els.ToArray()
     End Function
 End Module

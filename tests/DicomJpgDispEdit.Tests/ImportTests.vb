@@ -5,13 +5,14 @@ Public Class ImportTests
     Inherits FormTest
     Private Shared ReadOnly Raw16 As Integer() = {0, 10, 50, 100, 104, 150, 200, 255, 300, 400, 65000, 1, 2, 3, 4, 5, 6, 7, 8, 9, 11, 12, 13, 14}
 
-    ' A folder with MONOCHROME2 16 and 8 bit, RGB planar 0 and 1, a JPG, a PNG and a text file.
+    ' A folder with MONOCHROME2 16 and 8 bit (the 8 bit one with long-length elements before its
+    ' image tags), RGB planar 0 and 1, a JPG, a PNG and a text file.
     Private Shared Function MixedFolder() As String
         Dim d = NewFolder("mixed")
         Dim p16 = Raw16.SelectMany(Function(v) US(v)).ToArray()
         WriteDicom(Path.Combine(d, "m16.dcm"), False, DicomImage("20240115", "M16^TEST", "MONOCHROME2", 16, 4, 6, p16,
             {&H281050, "DS", "100"}, {&H281051, "DS", "300"}, {&H281052, "DS", "24"}, {&H281053, "DS", "2"}))
-        WriteDicom(Path.Combine(d, "m8.dcm"), False, DicomImage("20240116", "M8^TEST", "MONOCHROME2", 8, 3, 5, Enumerable.Range(0, 15).Select(Function(v) CByte(v * 17)).ToArray()))
+        WriteDicom(Path.Combine(d, "m8.dcm"), False, DicomImage("20240116", "M8^TEST", "MONOCHROME2", 8, 6, 5, Enumerable.Range(0, 30).Select(Function(v) CByte(v * 8)).ToArray(), LongLengthElements))
         WriteDicom(Path.Combine(d, "rgb0.dcm"), False, DicomImage("20240117", "RGB0", "RGB", 8, 2, 4, Enumerable.Range(0, 8).SelectMany(Function(v) {CByte(v * 30), CByte(100), CByte(255 - v * 30)}).ToArray(), {&H280006, "US", US(0)}))
         WriteDicom(Path.Combine(d, "rgb1.dcm"), False, DicomImage("20240118", "RGB1", "RGB", 8, 2, 4, Enumerable.Repeat(CByte(200), 8).Concat(Enumerable.Repeat(CByte(50), 8)).Concat(Enumerable.Repeat(CByte(10), 8)).ToArray(), {&H280006, "US", US(1)}))
         SaveImage(Path.Combine(d, "a.jpg"), 10, 10, Color.Green, ImageFormat.Jpeg)
@@ -34,20 +35,23 @@ Public Class ImportTests
         Assert.Equal("6", m.TextBox2.Text)
         Assert.Equal({"a.jpg", "b.png", "m16.bmp", "m8.bmp", "rgb0.bmp", "rgb1.bmp"}, ImageFiles().Select(Function(f) f.Name).OrderBy(Function(n) n, StringComparer.Ordinal))
 
-        ' 16 bit: slope, intercept, then the window (centre 100, width 300), rows padded to 8.
+        ' 16 bit: signed, then slope and intercept, then the window (centre 100, width 300), rows
+        ' padded to 8.
         Using b = LoadImage(Work & "\m16.bmp")
             Assert.Equal(New Size(8, 4), b.Size)
             For i = 0 To Raw16.Length - 1
-                Dim v As Long = Raw16(i) * 2 + 24
-                If v > 32768 Then v = v - 65536 + 1
+                Dim v As Long = If(Raw16(i) >= 32768, Raw16(i) - 65536, Raw16(i)) * 2 + 24
                 Dim expect = CInt(Math.Max(0, Math.Min(255, CLng((v - 100 + 150) * 255 / 300))))
                 Assert.Equal(expect, CInt(b.GetPixel(i Mod 6, i \ 6).R))
             Next
             Assert.Equal(Color.FromArgb(0, 0, 0).ToArgb(), b.GetPixel(7, 0).ToArgb())
         End Using
         Using b = LoadImage(Work & "\m8.bmp")
-            Assert.Equal(Color.FromArgb(7 * 17, 7 * 17, 7 * 17).ToArgb(), b.GetPixel(2, 1).ToArgb())
+            Assert.Equal(Color.FromArgb(7 * 8, 7 * 8, 7 * 8).ToArgb(), b.GetPixel(2, 1).ToArgb())
         End Using
+        For Each f In {"m16", "m8", "rgb0", "rgb1"}
+            AssertBmpSizes(Work & "\" & f & ".bmp")
+        Next
         Using b = LoadImage(Work & "\rgb0.bmp")
             Assert.Equal(Color.FromArgb(150, 100, 105).ToArgb(), b.GetPixel(1, 1).ToArgb())
         End Using
@@ -88,6 +92,7 @@ Public Class ImportTests
                     CByte(&H1B), CByte(&H24), CByte(&H42), CByte(&H42), CByte(&H40), CByte(&H4F), CByte(&H3A), CByte(&H1B), CByte(&H28), CByte(&H42)}
         Dim els = DicomImage("20231224", "", "MONOCHROME2", 8, 2, 4, New Byte(7) {}, {&H20010, "UI", "1.2.840.10008.1.2"}).ToList()
         els.Single(Function(e) CInt(e(0)) = &H100010)(2) = name
+        els.Last()(1) = Nothing ' pixel data in implicit VR, as its transfer syntax says
         WriteDicom(Path.Combine(d, "jis.dcm"), True, els.ToArray())
         Dim drop As New DataObject(DataFormats.FileDrop, New String() {Path.Combine(d, "jis.dcm")})
         Dim e1 As New DragEventArgs(drop, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.None)
@@ -117,7 +122,10 @@ Public Class ImportTests
         Dim m = Behind()
         Dim w = Paged(m, 7)
         Dim shown = Function() Array.IndexOf(w, m.PictureBox2.Width) + 1
-        m.Button4.PerformClick()
+        ' The next image is shown while another program holds it open for reading.
+        Using held As New FileStream(ImageFiles()(1).FullName, FileMode.Open, FileAccess.Read, FileShare.Read)
+            m.Button4.PerformClick()
+        End Using
         Assert.Equal({"2", "2"}, {m.TextBox1.Text, CStr(shown())})
         For i = 1 To 7 : m.Button4.PerformClick() : Next
         Assert.Equal({"7", "7"}, {m.TextBox1.Text, CStr(shown())})
