@@ -252,6 +252,10 @@ Partial Public Class FrmMain
             gstrPrintKomaCnt = "02"
             PrintDocument1.PrinterSettings.PrinterName = gstrPriterName
             myPaperKind = System.Drawing.Printing.PaperKind.A4
+            'プリンターの用紙からA4を選ぶ
+            For Each myPaperSize As System.Drawing.Printing.PaperSize In PrintDocument1.PrinterSettings.PaperSizes
+                If myPaperSize.Kind = myPaperKind Then PrintDocument1.DefaultPageSettings.PaperSize = myPaperSize
+            Next
             ' Portrait orientation on the chosen printer.
             PrintDocument1.DefaultPageSettings.Landscape = False
             PrintDocument1.Print()
@@ -282,6 +286,10 @@ Partial Public Class FrmMain
             gstrPrintKomaCnt = "03"
             PrintDocument1.PrinterSettings.PrinterName = gstrPriterName
             myPaperKind = System.Drawing.Printing.PaperKind.A4
+            'プリンターの用紙からA4を選ぶ
+            For Each myPaperSize As System.Drawing.Printing.PaperSize In PrintDocument1.PrinterSettings.PaperSizes
+                If myPaperSize.Kind = myPaperKind Then PrintDocument1.DefaultPageSettings.PaperSize = myPaperSize
+            Next
             PrintDocument1.DefaultPageSettings.Landscape = False
             PrintDocument1.Print()
         End If
@@ -310,6 +318,10 @@ Partial Public Class FrmMain
             gstrPrintKomaCnt = "08"
             PrintDocument1.PrinterSettings.PrinterName = gstrPriterName
             myPaperKind = System.Drawing.Printing.PaperKind.A4
+            'プリンターの用紙からA4を選ぶ
+            For Each myPaperSize As System.Drawing.Printing.PaperSize In PrintDocument1.PrinterSettings.PaperSizes
+                If myPaperSize.Kind = myPaperKind Then PrintDocument1.DefaultPageSettings.PaperSize = myPaperSize
+            Next
             PrintDocument1.DefaultPageSettings.Landscape = False
             PrintDocument1.Print()
         End If
@@ -391,9 +403,9 @@ Partial Public Class FrmMain
                 myBitmap = New System.Drawing.Bitmap(PictureBox8.Image)
         End Select
 
-        ' The source rectangle starts at (1,1), so the copy begins one pixel in from the top-left
-        ' corner. Its size is the control's size, not the image's.
-        rc = New System.Drawing.Rectangle(1, 1, PicWidth, PicHeight)
+        ' The source rectangle starts at the top-left corner (0,0). Its size is the control's size,
+        ' not the image's.
+        rc = New System.Drawing.Rectangle(0, 0, PicWidth, PicHeight)
 
         ' Fills the first empty slot in the fixed order 18, 19 … 25 and mirrors it into the
         ' matching print box 10 … 17. When all eight slots hold an image, nothing is placed.
@@ -562,6 +574,7 @@ Partial Public Class FrmMain
             ' Draws at the slot's size; the transform shrinks it into the box.
             G.DrawImage(PictureBox18.Image, 0, 0, PictureBox18.Width, _
                                                   PictureBox18.Height)
+            G.Dispose()
 
             .Refresh()
         End With
@@ -615,6 +628,7 @@ Partial Public Class FrmMain
             G.ScaleTransform(i_ratio, i_ratio)
             G.DrawImage(PictureBox19.Image, 0, 0, PictureBox19.Width, _
                                                   PictureBox19.Height)
+            G.Dispose()
 
             .Refresh()
         End With
@@ -667,6 +681,7 @@ Partial Public Class FrmMain
             G.ScaleTransform(i_ratio, i_ratio)
             G.DrawImage(PictureBox20.Image, 0, 0, PictureBox20.Width, _
                                                   PictureBox20.Height)
+            G.Dispose()
 
             .Refresh()
         End With
@@ -720,6 +735,7 @@ Partial Public Class FrmMain
             G.ScaleTransform(i_ratio, i_ratio)
             G.DrawImage(PictureBox21.Image, 0, 0, PictureBox21.Width, _
                                                   PictureBox21.Height)
+            G.Dispose()
 
             .Refresh()
         End With
@@ -773,6 +789,7 @@ Partial Public Class FrmMain
             G.ScaleTransform(i_ratio, i_ratio)
             G.DrawImage(PictureBox22.Image, 0, 0, PictureBox22.Width, _
                                                   PictureBox22.Height)
+            G.Dispose()
 
             .Refresh()
         End With
@@ -826,6 +843,7 @@ Partial Public Class FrmMain
             G.ScaleTransform(i_ratio, i_ratio)
             G.DrawImage(PictureBox23.Image, 0, 0, PictureBox23.Width, _
                                                   PictureBox23.Height)
+            G.Dispose()
 
             .Refresh()
         End With
@@ -878,6 +896,7 @@ Partial Public Class FrmMain
             G.ScaleTransform(i_ratio, i_ratio)
             G.DrawImage(PictureBox24.Image, 0, 0, PictureBox24.Width, _
                                                   PictureBox24.Height)
+            G.Dispose()
 
             .Refresh()
         End With
@@ -930,6 +949,7 @@ Partial Public Class FrmMain
             G.ScaleTransform(i_ratio, i_ratio)
             G.DrawImage(PictureBox25.Image, 0, 0, PictureBox25.Width, _
                                                   PictureBox25.Height)
+            G.Dispose()
 
             .Refresh()
         End With

@@ -95,7 +95,9 @@ Partial Public Class FrmMain
         ' The name line at 15,12 mm is drawn only when TextBox4 has text. The slots start at 25 mm
         ' and so stay below it.
         If Len(TextBox4.Text & "") >= 1 Then
-            g.DrawString("患者名：　" & TextBox4.Text & "　様", New Font("ＭＳ Ｐゴシック", 12), Brushes.Black, 15, 12)
+            Dim myNameFont As New Font("ＭＳ Ｐゴシック", 12)
+            g.DrawString("患者名：　" & TextBox4.Text & "　様", myNameFont, Brushes.Black, 15, 12)
+            myNameFont.Dispose()
         End If
 
         Select Case gstrPrintKomaCnt
@@ -419,6 +421,8 @@ Partial Public Class FrmMain
 
         End Select
 
+        bluePen.Dispose()
+        myFont.Dispose()
 
         Exit Sub
     End Sub
