@@ -138,14 +138,25 @@ Public Class ImportTests
             Invoke(m, pane & "_MouseWheel", m, Mouse(MouseButtons.None, 0, 0, -120))
             Assert.Equal("6", m.TextBox1.Text)
         Next
+        ' The widest image shown after the narrowest, by either button, fills the area's height.
+        Dim narrow = Array.IndexOf(w, w.Min()) + 1, wide = Array.IndexOf(w, w.Max()) + 1
+        For Each way In {m.Button3, m.Button4}
+            m.TextBox1.Text = CStr(narrow + 1) : m.Button3.PerformClick()
+            m.TextBox1.Text = CStr(If(way Is m.Button3, wide + 1, wide - 1)) : way.PerformClick()
+            Assert.Equal(wide, shown())
+            Assert.Equal(m.Height - 42, m.PictureBox1.Height, 1.0)
+        Next
         For i = 1 To 7 : m.Button3.PerformClick() : Next
         Assert.Equal({"1", "1"}, {m.TextBox1.Text, CStr(shown())})
-        ' Steps of 2, 2 and 4 in the other layouts.
-        For Each lay In New Object()() {New Object() {m.Button6, "3"}, New Object() {m.Button7, "3"}, New Object() {m.Button8, "5"}}
+        ' Steps of 2, 2 and 4 in the other layouts, forward and back (4 pages on to 5, or to 7, the
+        ' last, then one back).
+        For Each lay In New Object()() {New Object() {m.Button6, "3", "3"}, New Object() {m.Button7, "3", "3"}, New Object() {m.Button8, "5", "3"}}
             CType(lay(0), Button).PerformClick()
             Assert.Equal("1", m.TextBox1.Text)
             m.Button4.PerformClick()
             Assert.Equal(lay(1), m.TextBox1.Text)
+            m.Button4.PerformClick() : m.Button3.PerformClick()
+            Assert.Equal(lay(2), m.TextBox1.Text)
             m.Button3.PerformClick()
         Next
     End Sub
