@@ -59,10 +59,7 @@ Public Class Form2
 
     Private Sub ListView1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ListView1.Click
 
-        Dim gintHoziMax As Integer
-
-        gintHoziMax = ListView1.Items.Count
-        If gintHoziMax = 0 Then Exit Sub
+        If ListView1.Items.Count = 0 Then Exit Sub
 
     End Sub
 

@@ -4,9 +4,6 @@ Partial Public Class Form3
     Public Sub ConvDcmToBmp(ByVal pstrFullFileName As String, ByVal pstrFileName As String)
         Dim Pa(53) As Byte
         Dim pstrBmpFileName As String
-        pstrBmpFileName = pstrFileName
-        pstrBmpFileName = pstrBmpFileName.Replace(".dcm", ".bmp")
-        pstrBmpFileName = pstrBmpFileName.Replace(".DCM", ".bmp")
         pstrBmpFileName = "C:\meldaria\temp\RGB.bmp"
         If GetRightString(pstrBmpFileName, 3) <> "bmp" Then Exit Sub
         Dim fname As String
@@ -34,16 +31,11 @@ Partial Public Class Form3
         sexposis(1) = 0
         Dim namaeposis(2) As Integer
         namaeposis(1) = 0
-        Dim sLengths(2) As Integer
         sLposis(2) = 0
         sidposis(2) = 0
         bposis(2) = 0
         sexposis(2) = 0
         namaeposis(2) = 0
-        Dim day(5) As String
-        Dim sday(5) As String
-        Dim Tday(5) As String
-        Dim aday(5) As String
         Dim liList(20) As Short
         Dim dname(10) As String
         Dim pixcel As Integer
@@ -79,11 +71,6 @@ Partial Public Class Form3
             pbyte(3) = b(pd + 6)
             pbyte(4) = b(pd + 5)
             If pbyte(1) = &HFF And pbyte(2) = &HFF And pbyte(3) = &HFF And pbyte(4) = &HFF Then
-                Dim p3 As String
-                p3 = GetRightString("00" & Hex(b(pd + 2)), 2) & GetRightString("00" & Hex(b(pd + 1)), 2) & GetRightString("00" & Hex(b(pd + 4)), 2) & GetRightString("00" & Hex(b(pd + 3)), 2)
-                Dim jj = "(" & GetRightString("00" & Hex(b(pd + 2)), 2) & GetRightString("00" & Hex(b(pd + 1)), 2) & "," & _
-                GetRightString("00" & Hex(b(pd + 4)), 2) & GetRightString("00" & Hex(b(pd + 3)), 2) & "):" &
-                GetVR(p3) & ":"
                 pixcel = 0
                 pd = pd + 2 + 2 + 4 + pixcel
             Else
@@ -91,9 +78,6 @@ Partial Public Class Form3
                 Dim p3 As String
                 p3 = GetRightString("00" & Hex(b(pd + 2)), 2) & GetRightString("00" & Hex(b(pd + 1)), 2) & GetRightString("00" & Hex(b(pd + 4)), 2) & GetRightString("00" & Hex(b(pd + 3)), 2)
                 If p3 = "7FE00010" Then
-                    Dim jj = "(" & GetRightString("00" & Hex(b(pd + 2)), 2) & GetRightString("00" & Hex(b(pd + 1)), 2) & "," & _
-                 GetRightString("00" & Hex(b(pd + 4)), 2) & GetRightString("00" & Hex(b(pd + 3)), 2) & "):" &
-                 GetVR(p3) & ":" & pixcel & "  ppoint:" & pd + 8
                     Dim vv() As String
                     vv = Split(GetVRName(p3) & ",,,", ",")
                     With ListView2
@@ -155,9 +139,6 @@ Partial Public Class Form3
                     pd = pd + 2 + 2
                 Else
                     If pixcel = 0 Or pixcel > 100 Then
-                        Dim jj = "(" & GetRightString("00" & Hex(b(pd + 2)), 2) & GetRightString("00" & Hex(b(pd + 1)), 2) & "," & _
-                        GetRightString("00" & Hex(b(pd + 4)), 2) & GetRightString("00" & Hex(b(pd + 3)), 2) & "):" &
-                        GetVR(p3) & ":" & pixcel
                         Dim vv() As String
                         vv = Split(GetVRName(p3) & ",,,", ",")
                         With ListView2
@@ -201,7 +182,6 @@ Partial Public Class Form3
                                     If vv1 > 1 Then liList(vv1) = pixcel + 1 '最後の区切りの後の文字列の終わり
                                     pValue = ""
                                     If liList(1) = 0 Then
-                                        Dim vv2 As String = ""
                                         Dim pu As Short = 1
                                         Dim modd As Short = pixcel
                                         If modd >= 1 Then
@@ -214,7 +194,6 @@ Partial Public Class Form3
                                         End If
                                     End If
                                     If liList(1) >= 2 Then
-                                        Dim vv2 As String = ""
                                         Dim pu As Short = 1
                                         Dim modd As Short = liList(1) - 1
                                         If modd >= 1 Then
@@ -239,7 +218,6 @@ Partial Public Class Form3
                                                 Next pp
                                                 pValue = pValue & " " & A2K(vv4, "J")
                                             ElseIf pc = CByte("&H28") OrElse pc = CByte("&H29") Then
-                                                Dim vv2 As String = ""
                                                 Dim pu As Short = liList(j4) + 3
                                                 Dim modd As Short = liList(j4 + 1) - liList(j4) - 3
                                                 If modd >= 1 Then
@@ -264,9 +242,6 @@ Partial Public Class Form3
                                     pValue = GetString(a, 1)
                             End Select
                         End If
-                        Dim jj = "(" & GetRightString("00" & Hex(b(pd + 2)), 2) & GetRightString("00" & Hex(b(pd + 1)), 2) & "," & _
-                        GetRightString("00" & Hex(b(pd + 4)), 2) & GetRightString("00" & Hex(b(pd + 3)), 2) & "):" &
-                        GetVR(p3) & ":" & pixcel & ":" & pValue
                         Dim vv() As String
                         vv = Split(GetVRName(p3) & ",,,", ",")
                         With ListView2

@@ -127,7 +127,6 @@ Partial Public Class Form3
         Dim scaleX As Single
         Dim scaleY As Single
         Dim scale As Single
-        Dim strLines(10) As String
         '
         With PictureBox3
             If (.Image Is Nothing) = True Then
@@ -225,21 +224,18 @@ Partial Public Class Form3
         pen1 = New Pen(System.Drawing.Color.DeepPink, 1.0)
         If e.Button = MouseButtons.Left Then
             'e.X,e.Yは移動後の座標を表す
-            Dim e_X As Integer = e.X
-            Dim e_Y As Integer = e.Y
             Dim gr As Graphics = PictureBox1.CreateGraphics()
             ' Refresh repaints the stored image and erases the previous outline, so only the
             ' current outline shows. It is drawn on the screen only and never enters the bitmap.
             PictureBox1.Refresh()
-            'sPos,pen1,e_X,e_Yで長方形の描画
-            gr.DrawRectangle(pen1, sPos.X, sPos.Y, e_X - sPos.X, e_Y - sPos.Y)
+            'sPos,pen1,e.X,e.Yで長方形の描画
+            gr.DrawRectangle(pen1, sPos.X, sPos.Y, e.X - sPos.X, e.Y - sPos.Y)
             gr.Dispose()
         End If
         pen1.Dispose()
     End Sub
     Private Sub PictureBox1_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox1.MouseUp
-        Dim i_txtji, i_ptnji, i_pWidth, i_drawJikuLineWidth As Integer
-        Dim bnMoji As Boolean
+        Dim i_pWidth As Integer
         Dim g_rect(4) As Integer
         '
         Try
@@ -247,20 +243,10 @@ Partial Public Class Form3
             ' are recorded.
             i_pWidth = 1
 
-            Dim pen1, pen2 As Pen
-            Dim t_brush, p_brush As Brush
-            Dim fnt1, fnt2 As Font
-            pen1 = New Pen(Color.Black, i_pWidth)
+            Dim pen2 As Pen
             pen2 = New Pen(Color.Magenta, i_pWidth)
-            ' Create font.
-            fnt1 = New Font("ＭＳ ゴシック", 10)
-            fnt2 = New Font("ＭＳ ゴシック", 14)
-            ' Create brush.
-            t_brush = Brushes.Black
             If e.Button = MouseButtons.Left Then
                 'e.X,e.Yは移動後の座標を表す
-                Dim e_X As Integer = e.X
-                Dim e_Y As Integer = e.Y
 
                 '元画像を保存するには、新たなBitmapを生成してコピーする必要がある
                 Dim bmp As Bitmap = CType(PictureBox1.Image, Bitmap)
@@ -270,8 +256,8 @@ Partial Public Class Form3
                 ' rebuilds PictureBox1 from PictureBox3.
                 Dim g As Graphics = Graphics.FromImage(PictureBox1.Image)
 
-                'sPos,pen2,e_X,e_Yで長方形の描画
-                g.DrawRectangle(pen2, sPos.X, sPos.Y, e_X - sPos.X, e_Y - sPos.Y)
+                'sPos,pen2,e.X,e.Yで長方形の描画
+                g.DrawRectangle(pen2, sPos.X, sPos.Y, e.X - sPos.X, e.Y - sPos.Y)
                 PictureBox1.Refresh()
                 g.Dispose()
 
@@ -279,8 +265,8 @@ Partial Public Class Form3
                 ' as end minus start.
                 g_rect(1) = sPos.X
                 g_rect(2) = sPos.Y
-                g_rect(3) = e_X
-                g_rect(4) = e_Y
+                g_rect(3) = e.X
+                g_rect(4) = e.Y
 
                 ' Only the checked radio button's boxes receive the coordinates. RadioButton8
                 ' feeds TextBox25 to TextBox28, and RadioButton5 to 7 feed the three groups after
@@ -335,7 +321,7 @@ Partial Public Class Form3
                 End If
 
             End If
-            pen1.Dispose() : pen2.Dispose() : fnt1.Dispose() : fnt2.Dispose()
+            pen2.Dispose()
         Catch ex As Exception
         End Try
 
@@ -346,21 +332,12 @@ Partial Public Class Form3
     ''' whatever was drawn up to that point.
     ''' </summary>
     Public Sub Button14_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button14.Click
-        Dim i_txtji, i_ptnji, i_pWidth, i_drawJikuLineWidth As Integer
-        Dim bnMoji As Boolean
         Dim g_rect(4) As Integer
 
-        i_pWidth = 1
-
-        Dim pen1, pen2 As Pen
         Dim t_brush, p_brush As Brush
-        Dim fnt1, fnt2 As Font
-        If i_pWidth <= 1 Then i_pWidth = 1
-        pen1 = New Pen(Color.Black, i_pWidth)
-        pen2 = New Pen(Color.Magenta, i_pWidth)
+        Dim fnt1 As Font
         ' Create font.
         fnt1 = New Font("ＭＳ ゴシック", 10)
-        fnt2 = New Font("ＭＳ ゴシック", 14)
         ' Create brush.
         t_brush = Brushes.Black
         p_brush = Brushes.Black
@@ -405,26 +382,20 @@ Partial Public Class Form3
             End Select
 
             strMoji(2) = "" & ComboBox4.Text & ""
-            ' An unlisted or empty text colour leaves the black brush and pen set above.
+            ' An unlisted or empty text colour leaves the black brush set above.
             Select Case strMoji(2)
                 Case "黒"
                     t_brush = Brushes.Black
-                    pen1 = New Pen(Color.Black, i_pWidth)
                 Case "橙"
                     t_brush = Brushes.Orange
-                    pen1 = New Pen(Color.Orange, i_pWidth)
                 Case "赤"
                     t_brush = Brushes.Red
-                    pen1 = New Pen(Color.Red, i_pWidth)
                 Case "桃"
                     t_brush = Brushes.DeepPink
-                    pen1 = New Pen(Color.DeepPink, i_pWidth)
                 Case "青"
                     t_brush = Brushes.Blue
-                    pen1 = New Pen(Color.Blue, i_pWidth)
                 Case "白"
                     t_brush = Brushes.White
-                    pen1 = New Pen(Color.White, i_pWidth)
             End Select
 
             Dim bmp As Bitmap = CType(PictureBox1.Image, Bitmap)
@@ -458,7 +429,6 @@ Partial Public Class Form3
                 g.DrawString(strMoji(1), fnt1, t_brush, g_rect(1), g_rect(2))
                 '
             End If
-            Dim f_strVal2 As Single
 
 
             g_rect(1) = Val("" & TextBox13.Text & "")
@@ -571,7 +541,7 @@ Partial Public Class Form3
 
         Catch ex As Exception
         Finally
-            fnt1.Dispose() : fnt2.Dispose() : pen1.Dispose() : pen2.Dispose()
+            fnt1.Dispose()
         End Try
     End Sub
     ''' <summary>
@@ -580,14 +550,7 @@ Partial Public Class Form3
     ''' </summary>
     Public Sub Pic3ToPic1()
         Dim g As Graphics
-        Dim height_pic1 As Long
-        Dim width_pic1 As Long
-        Dim width_pic3 As Long
-        Dim height_pic3 As Long
-        Dim scaleX As Single
-        Dim scaleY As Single
         Dim scale As Single
-        Dim strLines(10) As String
         '
         With PictureBox3
             If (.Image Is Nothing) = True Then
@@ -600,8 +563,6 @@ Partial Public Class Form3
         PictureBox1.Width = PictureBox3.Width
         PictureBox1.Height = PictureBox3.Height
 
-        scaleX = CType(width_pic1, Single) / CType(width_pic3, Single)
-        scaleY = CType(height_pic1, Single) / CType(height_pic3, Single)
         scale = 1
         With PictureBox1
             .SizeMode = PictureBoxSizeMode.StretchImage

@@ -39,28 +39,18 @@ Partial Public Class Form3
         Dim l As Long  '// 汎用(Long)
 
         Dim bmp As Bitmap
-        Dim bcImage() As Byte  '//画像のバイト列
 
         Dim OriX As Long  '元の大きさ
         Dim OriY As Long
         Dim InsX As Long  '挿入部の大きさ
         Dim k As Long
         Dim col As Color
-        Dim GetData(3) As Byte
 
-        '********************************************************************
-        ReDim bcImage(53)
-        '********************************************************************
-
-        Dim FileName As String
         Dim cstrNameP As String
         Dim retByte() As Byte
         Dim tByte() As Byte
 
-        Const cintDimCount As Integer = 10
         Const cintTagLen As Integer = 5
-        Dim strData(cintDimCount) As String
-        Dim cstrNamebak As String
         Dim i0 As Long
         Dim j0 As Long
 
@@ -80,7 +70,6 @@ Partial Public Class Form3
         ' Spaces become "^", the DICOM person-name component separator. The name comes from
         ' cstrNameR only.
         cstrNameP = Replace(cstrNameP, " ", "^")
-        cstrNamebak = cstrNameP
 
 
         ' Two zero bytes seed gAddByte; they are stripped once all elements have been appended.
@@ -270,7 +259,7 @@ Partial Public Class Form3
 
         pstrTag1(19) = "0010"
         pstrTag2(19) = "0010"
-        pstrData(19) = cstrNamebak
+        pstrData(19) = cstrNameP
         pstrVR(19) = "STR"
 
         pstrTag1(20) = "0010"
@@ -540,13 +529,11 @@ Partial Public Class Form3
         '********************************************************************************
         AddByte(gAddByte, retByte)
 
-        FileName = pstrFileName
-
         ' File number 1 is fixed, so this fails if number 1 is already open elsewhere in the
         ' program.
         'Binaryモードは切り詰めないので、前の（長い）ファイルの残りが後ろに残らないよう先に消す
-        System.IO.File.Delete(FileName)
-        FileOpen(1, FileName, OpenMode.Binary, OpenAccess.Write)
+        System.IO.File.Delete(pstrFileName)
+        FileOpen(1, pstrFileName, OpenMode.Binary, OpenAccess.Write)
         FilePut(1, gAddByte)
         FileClose(1)
 

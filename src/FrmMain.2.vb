@@ -15,7 +15,6 @@ Partial Public Class FrmMain
         Dim elestr As String
         Dim recepno As Short
         Dim pt As Integer
-        Dim meisai As String
         Dim ppoint As Integer
         Dim a() As Byte
         Dim X As Integer
@@ -31,7 +30,6 @@ Partial Public Class FrmMain
         Dim sl1() As Integer
         Dim sh1() As Integer
         Dim nm1() As Integer
-        Dim se1() As Integer
         Dim index1() As Short
         Dim ppbuf() As Byte
         Dim inp1() As Byte
@@ -45,10 +43,6 @@ Partial Public Class FrmMain
         Dim sintenti1 As Long
         Dim matualpha1 As Long
         Dim hpoint1 As Integer
-        Dim strhtown() As String
-        Dim strmise() As String
-        Dim strpatid() As String
-        Dim strsdid() As String
         Dim vpixel As Single
         Dim stroutf As String
         Dim strchozokencon() As String
@@ -66,11 +60,6 @@ Partial Public Class FrmMain
         ReDim sl1(2)
         ReDim sh1(2)
         ReDim nm1(2)
-        ReDim se1(2)
-        ReDim strhtown(5)
-        ReDim strmise(5)
-        ReDim strpatid(5)
-        ReDim strsdid(5)
         ReDim index1(20)
         ReDim strchozokencon(10)
 
@@ -131,14 +120,11 @@ Partial Public Class FrmMain
             AE1(4) = inp(pt + 5)
 
             If AE1(1) = &HFF And AE1(2) = &HFF And AE1(3) = &HFF And AE1(4) = &HFF Then
-                elestr = GetRightString("00" & Hex(inp(pt + 2)), 2) & GetRightString("00" & Hex(inp(pt + 1)), 2) & GetRightString("00" & Hex(inp(pt + 4)), 2) & GetRightString("00" & Hex(inp(pt + 3)), 2)
-                meisai = "(" & GetRightString("00" & Hex(inp(pt + 2)), 2) & GetRightString("00" & Hex(inp(pt + 1)), 2) & "," & GetRightString("00" & Hex(inp(pt + 4)), 2) & GetRightString("00" & Hex(inp(pt + 3)), 2) & "):" & GetVR(elestr) & ":"
                 elelen = 0
                 pt = pt + 2 + 2 + 4 + elelen
             Else
                 elestr = GetRightString("00" & Hex(inp(pt + 2)), 2) & GetRightString("00" & Hex(inp(pt + 1)), 2) & GetRightString("00" & Hex(inp(pt + 4)), 2) & GetRightString("00" & Hex(inp(pt + 3)), 2)
                 If elestr = "7FE00010" Then
-                    meisai = "(" & GetRightString("00" & Hex(inp(pt + 2)), 2) & GetRightString("00" & Hex(inp(pt + 1)), 2) & "," & GetRightString("00" & Hex(inp(pt + 4)), 2) & GetRightString("00" & Hex(inp(pt + 3)), 2) & "):" & GetVR(elestr) & ":" & elelen & "  ppoint:" & pt + 8
                     ppoint = pt + 8
                     '明示的VR(OW/OB)ではVRと予約2バイトと長さ4バイトの後から画素
                     If Chr(AE1(4)) & Chr(AE1(3)) = "OW" Or Chr(AE1(4)) & Chr(AE1(3)) = "OB" Then ppoint = pt + 12
@@ -169,7 +155,6 @@ skip:
                     pt = pt + 2 + 2
                 Else
                     If elelen = 0 Or elelen > 100 Then
-                        meisai = "(" & GetRightString("00" & Hex(inp(pt + 2)), 2) & GetRightString("00" & Hex(inp(pt + 1)), 2) & "," & GetRightString("00" & Hex(inp(pt + 4)), 2) & GetRightString("00" & Hex(inp(pt + 3)), 2) & "):" & GetVR(elestr) & ":" & elelen
                     ElseIf pt + 8 + elelen > UBound(inp) Then
                         Exit For
                     Else
@@ -277,7 +262,6 @@ skip:
                         End Select
 
                         If i <= 196 And gintImageCnt <= 1200 Then gstrPatZoku(gintImageCnt, i + 4) = "(" & elestr & ") " & vntri
-                        meisai = "(" & GetRightString("00" & Hex(inp(pt + 2)), 2) & GetRightString("00" & Hex(inp(pt + 1)), 2) & "," & GetRightString("00" & Hex(inp(pt + 4)), 2) & GetRightString("00" & Hex(inp(pt + 3)), 2) & "):" & GetVR(elestr) & ":" & elelen & ":" & vntri
 
 
                         Select Case elestr

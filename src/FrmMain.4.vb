@@ -16,7 +16,6 @@ Partial Public Class FrmMain
         Dim wCc As Integer                                              'PictureBoxの高さ'
         Dim wCe As Integer                                              'PictureBoxの幅'
         Dim wPos1 As Integer                                            'TextBox1の画像NO'
-        Dim wPos2 As Integer                                            'TextBox2の画像NO'
         Dim wLoop As Integer                                            'ループカウンタ'
         Dim fi As FileInfo                                              'ファイル情報'
 
@@ -373,7 +372,6 @@ Partial Public Class FrmMain
         Dim sngWX As Single                                             'window X size'
         Dim sngWY As Single                                             'window Y size'
         Dim sngHH As Single                                             'HEIGHT size'
-        Dim SzPic As Size                                               'SZIE'
 
         With PictureBox6
             If .Image Is Nothing Then Exit Sub
@@ -400,8 +398,7 @@ Partial Public Class FrmMain
             .SizeMode = PictureBoxSizeMode.StretchImage            'SIZE MODE設定'
             ' The pane is shrunk to the scaled source size, so the limiting side fills exactly and
             ' the other side is smaller. The Button4 centring reads this size.
-            SzPic = New Size(CInt(sngYokowPic6 * sngHH), CInt(sngTatewPic6 * sngHH))
-            .Size = SzPic                                         'PICTUREサイズを倍率変更後サイズに設定'
+            .Size = New Size(CInt(sngYokowPic6 * sngHH), CInt(sngTatewPic6 * sngHH)) 'PICTUREサイズを倍率変更後サイズに設定'
             ' The bitmap is the same size as the pane, so StretchImage draws it 1:1.
             .Image = New Bitmap(.Width, .Height)                  '表示用イメージの生成'
             g = Graphics.FromImage(.Image)
@@ -431,7 +428,6 @@ Partial Public Class FrmMain
         Dim sngWX As Single                                             'window X size'
         Dim sngWY As Single                                             'window Y size'
         Dim sngHH As Single                                             'HEIGHT size'
-        Dim SzPic As Size                                               'SZIE'
 
         With PictureBox7
             If .Image Is Nothing Then Exit Sub
@@ -453,8 +449,7 @@ Partial Public Class FrmMain
 
         With PictureBox4
             .SizeMode = PictureBoxSizeMode.StretchImage            'SIZE MODE設定'
-            SzPic = New Size(CInt(sngYokowPic7 * sngHH), CInt(sngTatewPic7 * sngHH))
-            .Size = SzPic                                         'PICTUREサイズを倍率変更後サイズに設定'
+            .Size = New Size(CInt(sngYokowPic7 * sngHH), CInt(sngTatewPic7 * sngHH)) 'PICTUREサイズを倍率変更後サイズに設定'
             .Image = New Bitmap(.Width, .Height)                  '表示用イメージの生成'
             g = Graphics.FromImage(.Image)
             With g
@@ -482,7 +477,6 @@ Partial Public Class FrmMain
         Dim sngWX As Single                                             'window X size'
         Dim sngWY As Single                                             'window Y size'
         Dim sngHH As Single                                             'HEIGHT size'
-        Dim SzPic As Size                                               'SZIE'
 
         With PictureBox8
             If .Image Is Nothing Then Exit Sub
@@ -504,8 +498,7 @@ Partial Public Class FrmMain
 
         With PictureBox5
             .SizeMode = PictureBoxSizeMode.StretchImage            'SIZE MODE設定'
-            SzPic = New Size(CInt(sngYokowPic8 * sngHH), CInt(sngTatewPic8 * sngHH))
-            .Size = SzPic                                         'PICTUREサイズを倍率変更後サイズに設定'
+            .Size = New Size(CInt(sngYokowPic8 * sngHH), CInt(sngTatewPic8 * sngHH)) 'PICTUREサイズを倍率変更後サイズに設定'
             .Image = New Bitmap(.Width, .Height)                  '表示用イメージの生成'
             g = Graphics.FromImage(.Image)
             With g
@@ -797,8 +790,7 @@ Partial Public Class FrmMain
             '作成'
             Directory.CreateDirectory(strPathBMP)
 
-            Dim tPathID1 = "C:\meldaria\bmpimage\"                           'BMPデータ格納先'
-            diS = New DirectoryInfo(tPathID1)
+            diS = New DirectoryInfo("C:\meldaria\bmpimage\")
             ' Every file in the folder is copied, not only images, and files of the same name in
             ' the target are overwritten.
             For Each fiS In diS.GetFiles()

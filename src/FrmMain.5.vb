@@ -240,8 +240,6 @@ Partial Public Class FrmMain
         ' A mode of "NG" after the dialog closes stops here without printing.
         If gstrPrintMode = "NG" Then Exit Sub
         Dim myPaperKind As System.Drawing.Printing.PaperKind
-        Dim strPrinterList As Object
-        Dim strPapaerSize(10) As String
         ' A printer name of two characters or fewer counts as no printer chosen.
         If Len(gstrPriterName) <= 2 Then
             MsgBox("プリンターを選択して下さい。")
@@ -275,8 +273,6 @@ Partial Public Class FrmMain
 
         If gstrPrintMode = "NG" Then Exit Sub
         Dim myPaperKind As System.Drawing.Printing.PaperKind
-        Dim strPrinterList As Object
-        Dim strPapaerSize(10) As String
         If Len(gstrPriterName) <= 2 Then
             MsgBox("プリンターを選択して下さい。")
             Exit Sub
@@ -307,8 +303,6 @@ Partial Public Class FrmMain
 
         If gstrPrintMode = "NG" Then Exit Sub
         Dim myPaperKind As System.Drawing.Printing.PaperKind
-        Dim strPrinterList As Object
-        Dim strPapaerSize(10) As String
         If Len(gstrPriterName) <= 2 Then
             MsgBox("プリンターを選択して下さい。")
             Exit Sub
@@ -529,8 +523,6 @@ Partial Public Class FrmMain
         Dim i_ratio_w As Single
         Dim i_ratio_h As Single
         Dim i_ratio As Single
-        Dim strPrinterList As Object
-        Dim strPapaerSize(10) As String
 
         With PictureBox18
             ' Returns without drawing when slot 18 is empty, leaving PictureBox10 as it was.
@@ -594,8 +586,6 @@ Partial Public Class FrmMain
         Dim i_ratio_w As Single
         Dim i_ratio_h As Single
         Dim i_ratio As Single
-        Dim strPrinterList As Object
-        Dim strPapaerSize(10) As String
 
         With PictureBox19
             If .Image Is Nothing Then Exit Sub
@@ -648,8 +638,6 @@ Partial Public Class FrmMain
         Dim i_ratio_w As Single
         Dim i_ratio_h As Single
         Dim i_ratio As Single
-        Dim strPrinterList As Object
-        Dim strPapaerSize(10) As String
 
         With PictureBox20
             If .Image Is Nothing Then Exit Sub
@@ -702,8 +690,6 @@ Partial Public Class FrmMain
         Dim i_ratio_w As Single
         Dim i_ratio_h As Single
         Dim i_ratio As Single
-        Dim strPrinterList As Object
-        Dim strPapaerSize(10) As String
 
         With PictureBox21
             If .Image Is Nothing Then Exit Sub
@@ -756,8 +742,6 @@ Partial Public Class FrmMain
         Dim i_ratio_w As Single
         Dim i_ratio_h As Single
         Dim i_ratio As Single
-        Dim strPrinterList As Object
-        Dim strPapaerSize(10) As String
 
         With PictureBox22
             If .Image Is Nothing Then Exit Sub
@@ -810,8 +794,6 @@ Partial Public Class FrmMain
         Dim i_ratio_w As Single
         Dim i_ratio_h As Single
         Dim i_ratio As Single
-        Dim strPrinterList As Object
-        Dim strPapaerSize(10) As String
 
         With PictureBox23
             If .Image Is Nothing Then Exit Sub
@@ -863,8 +845,6 @@ Partial Public Class FrmMain
         Dim i_ratio_w As Single
         Dim i_ratio_h As Single
         Dim i_ratio As Single
-        Dim strPrinterList As Object
-        Dim strPapaerSize(10) As String
 
         With PictureBox24
             If .Image Is Nothing Then Exit Sub
@@ -916,8 +896,6 @@ Partial Public Class FrmMain
         Dim i_ratio_w As Single
         Dim i_ratio_h As Single
         Dim i_ratio As Single
-        Dim strPrinterList As Object
-        Dim strPapaerSize(10) As String
 
         With PictureBox25
             If .Image Is Nothing Then Exit Sub

@@ -75,19 +75,8 @@ Partial Public Class FrmMain
     ''' </summary>
     Private Sub PrintDocument1_PrintPage(ByVal sender As System.Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PrintDocument1.PrintPage
         Dim g As Graphics
-        Dim bluePen As Pen
-        Dim drawBrush As Brush
-        Dim myFont As Font
-
-        Dim arrKomoku(10) As String
 
         g = e.Graphics
-
-        bluePen = New Pen(Color.Black, 0.2)
-        myFont = New Font("ＭＳ ゴシック", 12)
-
-        drawBrush = System.Drawing.Brushes.Black
-
 
         ' All positions and sizes below are in millimetres.
         g.PageUnit = GraphicsUnit.Millimeter
@@ -421,10 +410,6 @@ Partial Public Class FrmMain
 
         End Select
 
-        bluePen.Dispose()
-        myFont.Dispose()
-
-        Exit Sub
     End Sub
 
 
