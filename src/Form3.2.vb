@@ -151,7 +151,7 @@ Partial Public Class Form3
                         End With
                     Else
                         If pixcel > UBound(b) - pd - 8 Then Exit For
-                        vr = (GetVR(p3))
+                        vr = GetVR(p3)
                         If vr = "US" OrElse vr = "UL" Then
                             ReDim a(pixcel - 1)
                             For bt = 0 To pixcel - 1
@@ -174,7 +174,7 @@ Partial Public Class Form3
                                     Dim vv1 As Short = 1
                                     For j1 = 1 To pixcel
                                         pcha = c(j1)
-                                        If pcha = CByte("&H1B") AndAlso vv1 < 20 Then
+                                        If pcha = &H1B AndAlso vv1 < 20 Then
                                             liList(vv1) = j1
                                             vv1 = vv1 + 1
                                         End If
@@ -210,14 +210,14 @@ Partial Public Class Form3
                                     For j4 = 1 To 20
                                         If liList(j4) <> 0 AndAlso liList(j4) < pixcel Then
                                             pc = c(liList(j4) + 1)
-                                            If pc = CByte("&H24") Then
+                                            If pc = &H24 Then
                                                 Dim vv4 As String = ""
                                                 Dim pu As Short = liList(j4) + 3
                                                 For pp = pu To liList(j4 + 1) - 1
                                                     vv4 = vv4 & GetRightString("00" & Hex(c(pp)), 2)
                                                 Next pp
                                                 pValue = pValue & " " & A2K(vv4, "J")
-                                            ElseIf pc = CByte("&H28") OrElse pc = CByte("&H29") Then
+                                            ElseIf pc = &H28 OrElse pc = &H29 Then
                                                 Dim pu As Short = liList(j4) + 3
                                                 Dim modd As Short = liList(j4 + 1) - liList(j4) - 3
                                                 If modd >= 1 Then

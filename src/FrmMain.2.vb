@@ -180,7 +180,7 @@ skip:
                                         Dim p As Short
                                         p = 1
                                         For k = 1 To elelen
-                                            If ppbuf(k) = "&H1B" And p <= 19 Then
+                                            If ppbuf(k) = &H1B And p <= 19 Then
                                                 index1(p) = k
                                                 p = p + 1
                                             End If
@@ -220,7 +220,7 @@ skip:
 
                                             If index1(k) > 0 And index1(k) < elelen Then
                                                 Select Case ppbuf(index1(k) + 1)
-                                                    Case "&H24" '--JIS2
+                                                    Case &H24 '--JIS2
                                                         strconv = ""
                                                         recepno = index1(k) + 3
                                                         dcmlen = index1(k + 1) - 1
@@ -228,7 +228,7 @@ skip:
                                                             strconv = strconv + GetRightString("00" & Hex(ppbuf(j)), 2)
                                                         Next j
                                                         vatai = vatai & " " & A2K(strconv, "J")
-                                                    Case "&H28", "&H29"   '--Iso
+                                                    Case &H28, &H29   '--Iso
                                                         strconv = ""
                                                         recepno = index1(k) + 3
                                                         dcmlen = index1(k + 1) - index1(k) - 3
