@@ -38,7 +38,7 @@ Partial Public Class Form3
         namaeposis(2) = 0
         Dim liList(20) As Short
         Dim dname(10) As String
-        Dim pixcel As Integer
+        Dim elelen As Integer
         Dim vr As String
         Dim pbyte(8) As Byte
         Dim stockyoko As Integer
@@ -56,8 +56,8 @@ Partial Public Class Form3
         pstrSOP03 = ""
         Dim pWidCenter As Long = 0
         Dim pWidWidth As Long = 1000
-        Dim pyobi As Long = 0
-        Dim pybaia As Single = 1.0
+        Dim pIntercept As Long = 0
+        Dim pSlope As Single = 1.0
         Dim pModality As String = ""
         dname(1) = ""
         dname(2) = ""
@@ -71,10 +71,10 @@ Partial Public Class Form3
             pbyte(3) = b(pd + 6)
             pbyte(4) = b(pd + 5)
             If pbyte(1) = &HFF And pbyte(2) = &HFF And pbyte(3) = &HFF And pbyte(4) = &HFF Then
-                pixcel = 0
-                pd = pd + 2 + 2 + 4 + pixcel
+                elelen = 0
+                pd = pd + 2 + 2 + 4 + elelen
             Else
-                pixcel = pbyte(1) * 256 * 256 * 256 + pbyte(2) * 256 * 256 + pbyte(3) * 256 + pbyte(4)
+                elelen = pbyte(1) * 256 * 256 * 256 + pbyte(2) * 256 * 256 + pbyte(3) * 256 + pbyte(4)
                 Dim p3 As String
                 p3 = GetRightString("00" & Hex(b(pd + 2)), 2) & GetRightString("00" & Hex(b(pd + 1)), 2) & GetRightString("00" & Hex(b(pd + 4)), 2) & GetRightString("00" & Hex(b(pd + 3)), 2)
                 If p3 = "7FE00010" Then
@@ -84,7 +84,7 @@ Partial Public Class Form3
                         .Items.Add(p3, Rcount)
                         .Items.Item(Rcount).SubItems.Add(vv(1))
                         .Items.Item(Rcount).SubItems.Add(vv(0))
-                        .Items.Item(Rcount).SubItems.Add(pixcel)
+                        .Items.Item(Rcount).SubItems.Add(elelen)
                         .Items.Item(Rcount).SubItems.Add("")
                         Rcount = Rcount + 1
                     End With
@@ -115,7 +115,7 @@ Partial Public Class Form3
                 vr = "FD" OrElse _
                 vr = "SL" OrElse _
                 vr = "SS" Then
-                    pixcel = pbyte(1) * 256 + pbyte(2)
+                    elelen = pbyte(1) * 256 + pbyte(2)
                 Else
                     If vr = "OW" OrElse vr = "OB" OrElse vr = "SQ" OrElse vr = "UN" OrElse vr = "OF" OrElse vr = "UT" Then
                         If pd + 12 > UBound(b) Then Exit For
@@ -124,45 +124,45 @@ Partial Public Class Form3
                         pbyte(7) = b(pd + 10)
                         pbyte(8) = b(pd + 9)
                         If pbyte(5) = &HFF And pbyte(6) = &HFF And pbyte(7) = &HFF And pbyte(8) = &HFF Then
-                            pixcel = 0
+                            elelen = 0
                             pd = pd + 2 + 2
                         Else
-                            pixcel = pbyte(5) * 256 * 256 * 256 + pbyte(6) * 256 * 256 + pbyte(7) * 256 + pbyte(8)
+                            elelen = pbyte(5) * 256 * 256 * 256 + pbyte(6) * 256 * 256 + pbyte(7) * 256 + pbyte(8)
                             pd = pd + 2 + 2
                         End If
                     Else
-                        pixcel = pbyte(1) * 256 * 256 * 256 + pbyte(2) * 256 * 256 + pbyte(3) * 256 + pbyte(4)
+                        elelen = pbyte(1) * 256 * 256 * 256 + pbyte(2) * 256 * 256 + pbyte(3) * 256 + pbyte(4)
                     End If
                 End If
                 Dim pValue As String
                 If p3 = "49444D43" Then
                     pd = pd + 2 + 2
                 Else
-                    If pixcel = 0 Or pixcel > 100 Then
+                    If elelen = 0 Or elelen > 100 Then
                         Dim vv() As String
                         vv = Split(GetVRName(p3) & ",,,", ",")
                         With ListView2
                             .Items.Add(p3, Rcount)
                             .Items.Item(Rcount).SubItems.Add(vv(1))
                             .Items.Item(Rcount).SubItems.Add(vv(0))
-                            .Items.Item(Rcount).SubItems.Add(pixcel)
+                            .Items.Item(Rcount).SubItems.Add(elelen)
                             .Items.Item(Rcount).SubItems.Add("")
                             Rcount = Rcount + 1
                         End With
                     Else
-                        If pixcel > UBound(b) - pd - 8 Then Exit For
+                        If elelen > UBound(b) - pd - 8 Then Exit For
                         vr = GetVR(p3)
                         If vr = "US" OrElse vr = "UL" Then
-                            ReDim a(pixcel - 1)
-                            For bt = 0 To pixcel - 1
+                            ReDim a(elelen - 1)
+                            For bt = 0 To elelen - 1
                                 a(bt) = b(pd + 9 + bt)
                             Next
                             pValue = GetNum(a)
                         Else
                             Select Case p3
                                 Case "00100010", "00080080", "00080081", "00081030", "00081040", "00181030"
-                                    ReDim c(pixcel)
-                                    For bs = 1 To pixcel
+                                    ReDim c(elelen)
+                                    For bs = 1 To elelen
                                         c(bs) = b(pd + 8 + bs)
                                     Next
                                     Dim j2 As Short
@@ -172,18 +172,18 @@ Partial Public Class Form3
                                     Dim j1 As Short
                                     Dim pcha As Byte
                                     Dim vv1 As Short = 1
-                                    For j1 = 1 To pixcel
+                                    For j1 = 1 To elelen
                                         pcha = c(j1)
                                         If pcha = &H1B AndAlso vv1 < 20 Then
                                             liList(vv1) = j1
                                             vv1 = vv1 + 1
                                         End If
                                     Next j1
-                                    If vv1 > 1 Then liList(vv1) = pixcel + 1 '最後の区切りの後の文字列の終わり
+                                    If vv1 > 1 Then liList(vv1) = elelen + 1 '最後の区切りの後の文字列の終わり
                                     pValue = ""
                                     If liList(1) = 0 Then
                                         Dim pu As Short = 1
-                                        Dim modd As Short = pixcel
+                                        Dim modd As Short = elelen
                                         If modd >= 1 Then
                                             Dim ba() As Byte
                                             ReDim ba(modd - 1)
@@ -208,7 +208,7 @@ Partial Public Class Form3
                                     Dim pc As Byte
                                     Dim j4 As Short
                                     For j4 = 1 To 20
-                                        If liList(j4) <> 0 AndAlso liList(j4) < pixcel Then
+                                        If liList(j4) <> 0 AndAlso liList(j4) < elelen Then
                                             pc = c(liList(j4) + 1)
                                             If pc = &H24 Then
                                                 Dim vv4 As String = ""
@@ -235,8 +235,8 @@ Partial Public Class Form3
                                     pValue = Replace(pValue, "^", " ")
                                     pValue = LTrim(pValue)
                                 Case Else
-                                    ReDim a(pixcel - 1)
-                                    For bt = 0 To pixcel - 1
+                                    ReDim a(elelen - 1)
+                                    For bt = 0 To elelen - 1
                                         a(bt) = b(pd + 9 + bt)
                                     Next
                                     pValue = GetString(a, 1)
@@ -248,7 +248,7 @@ Partial Public Class Form3
                             .Items.Add(p3, Rcount)
                             .Items.Item(Rcount).SubItems.Add(vv(1))
                             .Items.Item(Rcount).SubItems.Add(vv(0))
-                            .Items.Item(Rcount).SubItems.Add(pixcel)
+                            .Items.Item(Rcount).SubItems.Add(elelen)
                             .Items.Item(Rcount).SubItems.Add(Trim(pValue))
                             Rcount = Rcount + 1
                         End With
@@ -260,20 +260,20 @@ Partial Public Class Form3
                                 pModality = Trim(pValue)
                             Case "00100010"
                                 sLposis(1) = pd
-                                sLposis(2) = pixcel
+                                sLposis(2) = elelen
                                 dname(2) = Trim(pValue)
                             Case "00100020"
                                 sidposis(1) = pd
-                                sidposis(2) = pixcel
+                                sidposis(2) = elelen
                             Case "00100030"
                                 bposis(1) = pd
-                                bposis(2) = pixcel
+                                bposis(2) = elelen
                             Case "00100040"
                                 sexposis(1) = pd
-                                sexposis(2) = pixcel
+                                sexposis(2) = elelen
                             Case "00101010"
                                 namaeposis(1) = pd
-                                namaeposis(2) = pixcel
+                                namaeposis(2) = elelen
                             Case "00280011" ' 幅
                                 stockyoko = Val(pValue)
                             Case "00280010"   ' 高さ
@@ -289,9 +289,9 @@ Partial Public Class Form3
                             Case "00281051"
                                 pWidWidth = Val(pValue)
                             Case "00281052"
-                                pyobi = Val(pValue)
+                                pIntercept = Val(pValue)
                             Case "00281053"
-                                pybaia = Val(pValue)
+                                pSlope = Val(pValue)
                             Case "00200010"
                                 pstrstudy_id = Trim(pValue)
                             Case "00200011"
@@ -307,8 +307,8 @@ Partial Public Class Form3
                             Case Else
                         End Select
                     End If
-                    If pixcel > UBound(b) - pd - 8 Then Exit For
-                    pd = pd + 2 + 2 + 4 + pixcel
+                    If elelen > UBound(b) - pd - 8 Then Exit For
+                    pd = pd + 2 + 2 + 4 + elelen
                 End If
             End If
         Next
@@ -327,8 +327,8 @@ Partial Public Class Form3
         Dim urabox As Short
         Dim j, k, t As Integer
         Dim syomen1, syomen As Integer
-        Dim abcd As Long
-        Dim abcd1, abcd2 As Double
+        Dim pPixValue As Long
+        Dim pLowByte, pHighByte As Double
         Pa(0) = &H42
         Pa(1) = &H4D
         'FILE SIZ
@@ -426,13 +426,13 @@ Partial Public Class Form3
                     For j = 1 To stocktate
                         For k = 1 To stockyoko
                             M = (k - 1) * 3 + (stocktate - j) * (stockyoko + pcheck) * 3 + 54 - 1
-                            Dim qq As Integer
-                            qq = pdatposi + k + (j - 1) * stockyoko
-                            Dim subqq As Integer
-                            subqq = stockyoko * stocktate
-                            a(M + 1) = b(qq + subqq * 2)
-                            a(M + 2) = b(qq + subqq)
-                            a(M + 3) = b(qq)
+                            Dim pSrcPos As Integer
+                            pSrcPos = pdatposi + k + (j - 1) * stockyoko
+                            Dim pPlaneSize As Integer
+                            pPlaneSize = stockyoko * stocktate
+                            a(M + 1) = b(pSrcPos + pPlaneSize * 2)
+                            a(M + 2) = b(pSrcPos + pPlaneSize)
+                            a(M + 3) = b(pSrcPos)
                         Next k
                     Next j
                     For k = 1 To 54
@@ -496,21 +496,21 @@ Partial Public Class Form3
                 For k = 1 To stockyoko
                     M = (k - 1) * 3 + (stocktate - j) * (stockyoko + pcheck) * 3 + 54 - 1
                     syomen = pdatposi + (k - 1) * 2 + (j - 1) * stockyoko * 2
-                    abcd1 = b(syomen + 1)
-                    abcd2 = b(syomen + 2)
-                    abcd = CLng(abcd2) * 256 + CLng(abcd1)
-                    If abcd >= 32768 Then
-                        abcd = abcd - (65536)
+                    pLowByte = b(syomen + 1)
+                    pHighByte = b(syomen + 2)
+                    pPixValue = CLng(pHighByte) * 256 + CLng(pLowByte)
+                    If pPixValue >= 32768 Then
+                        pPixValue = pPixValue - (65536)
                     End If
-                    abcd = pybaia * abcd + pyobi
-                    abcd = (abcd - pWidCenter + pWidWidth / 2) * 255 / pWidWidth
-                    If abcd <= 0 Then
-                        abcd = 0
+                    pPixValue = pSlope * pPixValue + pIntercept
+                    pPixValue = (pPixValue - pWidCenter + pWidWidth / 2) * 255 / pWidWidth
+                    If pPixValue <= 0 Then
+                        pPixValue = 0
                     End If
-                    If abcd >= 255 Then
-                        abcd = 255
+                    If pPixValue >= 255 Then
+                        pPixValue = 255
                     End If
-                    subbox = abcd
+                    subbox = pPixValue
                     a(M + 1) = subbox
                     a(M + 2) = subbox
                     a(M + 3) = subbox

@@ -348,14 +348,14 @@ Partial Public Class Form3
             ' clean copy.
             Pic3ToPic1()
 
-            Dim f_strVal1 As Single
+            Dim sngFontSize As Single
             Dim strMoji(10) As String
             ' Val reads the leading number of the font size text, so "12pt" gives 12. Empty or
             ' non-numeric text gives 0, which the next line raises to the 6 point minimum.
-            f_strVal1 = Val("" & ComboBox2.Text & "")
-            If f_strVal1 <= 6 Then f_strVal1 = 6
+            sngFontSize = Val("" & ComboBox2.Text & "")
+            If sngFontSize <= 6 Then sngFontSize = 6
             fnt1.Dispose()
-            fnt1 = New Font("ＭＳ ゴシック", f_strVal1)
+            fnt1 = New Font("ＭＳ ゴシック", sngFontSize)
 
             ' "01" means fill the area background with p_brush. An unlisted or empty background
             ' colour sets "00", and only text is drawn.

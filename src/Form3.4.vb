@@ -17,7 +17,7 @@ Partial Public Class Form3
         Dim mstrCnvExtension As String
         Dim Idx As Integer
 
-        Dim JpgFileName As String
+        Dim BmpFileName As String
 
 
         mintFileCnt = ListView1.Items.Count
@@ -98,7 +98,7 @@ Partial Public Class Form3
 
                     ' The temp folder was cleared at the top of the loop, so this file must come
                     ' from the steps above in this same pass.
-                    JpgFileName = "C:\meldaria\temp\RGB01.bmp"
+                    BmpFileName = "C:\meldaria\temp\RGB01.bmp"
                     mstrDate = Format(DateTimePicker1.Value, "yyyyMMdd")
                     ' A stored exam date replaces the picker value only when it has exactly 8
                     ' characters, matching the yyyyMMdd form.
@@ -120,7 +120,7 @@ Partial Public Class Form3
                     mstrStnam = CStr(Idx)
                     ' The new DICOM file keeps the source file name, inside the NewDCM subfolder.
                     mstrConvFile(5) = ListView1.Items(Idx).SubItems(2).Text & "\NewDCM\" & ListView1.Items(Idx).SubItems(1).Text
-                    RGB2DCMImage(JpgFileName, mstrStnam, mstrDate, mstrPid, mstrFileCnt, mstrDbrth, mstrHp, mstrSn, mstrFn, mstrTantou, mstrSex, mstrConvFile(5))
+                    RGB2DCMImage(BmpFileName, mstrStnam, mstrDate, mstrPid, mstrFileCnt, mstrDbrth, mstrHp, mstrSn, mstrFn, mstrTantou, mstrSex, mstrConvFile(5))
 
                 ' Plain images are only re-saved, under the chosen format's extension. No DICOM file
                 ' is written for them.

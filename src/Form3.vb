@@ -60,17 +60,17 @@ Partial Public Class Form3
         If ofd.ShowDialog() = DialogResult.OK Then
             'OKボタンがクリックされたとき
             Dim strFileName As String
-            Dim Workstr() As String
+            Dim strPathParts() As String
             Dim Cnt2 As Integer
             strFileName = ofd.FileName
 
             ' Rebuilds the folder by joining every segment but the last (the file name), each
             ' followed by "\", so "C:\img\a.dcm" gives "C:\img\". If the dialog is cancelled,
             ' strPath stays empty.
-            Workstr = strFileName.Split("\"c, "/"c)
-            If Workstr.GetLowerBound(0) < Workstr.GetUpperBound(0) Then
-                For Cnt2 = Workstr.GetLowerBound(0) To Workstr.GetUpperBound(0) - 1
-                    strPath = strPath & Workstr(Cnt2) & "\"
+            strPathParts = strFileName.Split("\"c, "/"c)
+            If strPathParts.GetLowerBound(0) < strPathParts.GetUpperBound(0) Then
+                For Cnt2 = strPathParts.GetLowerBound(0) To strPathParts.GetUpperBound(0) - 1
+                    strPath = strPath & strPathParts(Cnt2) & "\"
                 Next Cnt2
             End If
         End If
@@ -226,15 +226,15 @@ Partial Public Class Form3
         strAPath(1) = ListView1.SelectedItems(0).SubItems(2).Text & "\" & ListView1.SelectedItems(0).SubItems(1).Text
         strAPath(2) = ListView1.SelectedItems(0).SubItems(1).Text & ""
         '拡張子
-        Dim Exe As String = GetRightString(strAPath(1), 3)
-        If Exe = "dcm" Or Exe = "DCM" Then
+        Dim strExt As String = GetRightString(strAPath(1), 3)
+        If strExt = "dcm" Or strExt = "DCM" Then
             ConvDcmToBmp(strAPath(1), strAPath(2)) 'BMPに変換
             ' A DICOM file is drawn from the fixed bitmap in the temp folder, not from the
             ' selected file itself.
             DrawImage("C:\meldaria\temp\RGB.bmp")
             Call Pic3ToPic1()
             Call Pic3ToPic2()
-        ElseIf Exe = "jpg" Or Exe = "JPG" Or Exe = "bmp" Or Exe = "BMP" Or Exe = "png" Or Exe = "PNG" Then
+        ElseIf strExt = "jpg" Or strExt = "JPG" Or strExt = "bmp" Or strExt = "BMP" Or strExt = "png" Or strExt = "PNG" Then
             ' Only this branch empties the tag list.
             ListView2.Items.Clear()
             DrawImage(strAPath(1))

@@ -22,8 +22,8 @@ Partial Public Class FrmMain
         Dim sdp As Integer
         Dim dp As Integer
         Dim pp As Integer
-        Dim bppix As Double
-        Dim bpsize As Double
+        Dim bplow As Double
+        Dim bphigh As Double
         Dim AE1(8) As Byte
         Dim r1() As Integer
         Dim sc1() As Integer
@@ -43,7 +43,7 @@ Partial Public Class FrmMain
         Dim sintenti1 As Long
         Dim matualpha1 As Long
         Dim hpoint1 As Integer
-        Dim vpixel As Single
+        Dim vslope As Single
         Dim stroutf As String
         Dim strchozokencon() As String
         Dim vntri As String
@@ -101,7 +101,7 @@ Partial Public Class FrmMain
         sclevel1 = 0
         scwidth1 = 1000
         sintercept = 0
-        vpixel = 1.0#
+        vslope = 1.0#
 
         strchozokencon(1) = ""
         strchozokencon(2) = ""
@@ -306,7 +306,7 @@ skip:
                             Case "00281052"   '--sintercept
                                 sintercept = Val(vntri)
                             Case "00281053"   '--slope
-                                vpixel = Val(vntri)
+                                vslope = Val(vntri)
 
                         End Select
                     End If
@@ -543,9 +543,9 @@ skip:
                     sdp = ((X - 1) * 3) + ((vslicenum1 - y) * (vhmatrixsize1 + matualpha1) * 3) + 54 - 1
                     dp = ppoint + ((X - 1) * 2) + ((y - 1) * vhmatrixsize1 * 2)
 
-                    bppix = inp(dp + 1)
-                    bpsize = inp(dp + 2)
-                    sintenti1 = CLng(bpsize) * 256 + CLng(bppix)
+                    bplow = inp(dp + 1)
+                    bphigh = inp(dp + 2)
+                    sintenti1 = CLng(bphigh) * 256 + CLng(bplow)
 
                     If sintenti1 >= 32768 Then
 
@@ -553,7 +553,7 @@ skip:
 
                     End If
 
-                    sintenti1 = (vpixel * sintenti1) + sintercept
+                    sintenti1 = (vslope * sintenti1) + sintercept
 
                     sintenti1 = ((sintenti1 - sclevel1 + (scwidth1 / 2)) * 255) / scwidth1
 

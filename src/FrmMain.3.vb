@@ -110,15 +110,15 @@ Partial Public Class FrmMain
             End If
         End With
 
-        Dim strTitle As String
+        Dim strExt As String
         Dim dobj As DirectoryInfo
         dobj = New DirectoryInfo("C:\meldaria\bmpimage\")
         For Each pobj As FileInfo In dobj.GetFiles()
-            strTitle = pobj.Extension
+            strExt = pobj.Extension
             ' Only all-lowercase or all-uppercase extensions count, so a mixed-case name such as
             ' .Jpg is skipped and does not take an image number.
-            If strTitle = ".bmp" Or strTitle = ".jpg" Or strTitle = ".png" Or _
-               strTitle = ".BMP" Or strTitle = ".JPG" Or strTitle = ".PNG" Then
+            If strExt = ".bmp" Or strExt = ".jpg" Or strExt = ".png" Or _
+               strExt = ".BMP" Or strExt = ".JPG" Or strExt = ".PNG" Then
                 If gstrMode = "11" Then
                     If intloop = intstartImg Then
                         ' PictureBox2 must be loaded first, because the next call reads its image
@@ -237,33 +237,33 @@ Partial Public Class FrmMain
     Private Sub PictureBox1_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles PictureBox1.DragDrop
         Dim objFileName() As String
         Dim ii As Integer
-        Dim strPathFile As String
+        Dim strDropExt As String
         objFileName = CType(e.Data.GetData(DataFormats.FileDrop), String())
         ' The extension is taken as the last four characters, so only three-letter extensions in
         ' all-lower or all-upper case are accepted. Any other name ends the drop with no effect.
-        strPathFile = objFileName(0).Substring(objFileName(0).Length - 4)
-        Dim strTitle As String
-        strTitle = ""
+        strDropExt = objFileName(0).Substring(objFileName(0).Length - 4)
+        Dim strFolder As String
+        strFolder = ""
         Dim dobj As DirectoryInfo
         Dim i As Integer
         Dim j As Integer
         Dim strPath As String
-        Dim strFolder As String
-        Dim Saveslite() As String
-        Select Case strPathFile
+        Dim strDropFile As String
+        Dim strPathParts() As String
+        Select Case strDropExt
             Case ".jpg", ".JPG", ".bmp", ".BMP", ".png", ".PNG", ".dcm", ".DCM"
-                strFolder = objFileName(0)
+                strDropFile = objFileName(0)
                 ' Rebuilds the folder from every path segment except the last, keeping a trailing
                 ' backslash. Example: C:\a\b.dcm gives C:\a\.
-                Saveslite = strFolder.Split("\"c, "/"c)
-                If Saveslite.GetLowerBound(0) < Saveslite.GetUpperBound(0) Then
-                    For ii = Saveslite.GetLowerBound(0) To Saveslite.GetUpperBound(0) - 1
-                        strTitle = strTitle & Saveslite(ii) & "\"
+                strPathParts = strDropFile.Split("\"c, "/"c)
+                If strPathParts.GetLowerBound(0) < strPathParts.GetUpperBound(0) Then
+                    For ii = strPathParts.GetLowerBound(0) To strPathParts.GetUpperBound(0) - 1
+                        strFolder = strFolder & strPathParts(ii) & "\"
                     Next
                 End If
 
                 ' A name with no folder part leaves nothing to load.
-                If Len(strTitle) = 0 Then Exit Sub
+                If Len(strFolder) = 0 Then Exit Sub
 
                 With PictureBox1
                     If Not .Image Is Nothing Then
@@ -334,16 +334,13 @@ Partial Public Class FrmMain
                 ' Creating the folder first ensures the deletion below and the final listing both
                 ' find it.
                 Directory.CreateDirectory(strPath & "\")
-                Dim strFolder2 As String
-                strFolder2 = ""
-                strFolder2 = strTitle
                 ' When the dropped file is already in the working folder, its contents are kept,
                 ' since they are the images being loaded.
-                If strTitle = "C:\meldaria\bmpimage\" Then
+                If strFolder = "C:\meldaria\bmpimage\" Then
                 Else
                     Call DeleteFiles("C:\meldaria\bmpimage")
                 End If
-                If Len(strFolder2) < 2 Then Exit Sub
+                If Len(strFolder) < 2 Then Exit Sub
                 ' gstrPatZoku must already be sized to at least (1200, 200) or this loop throws.
                 ' Rows and columns 0 are not cleared.
                 For i = 1 To 1200
@@ -356,25 +353,25 @@ Partial Public Class FrmMain
                 Dim intFileCnt As Integer
                 ' This first shows the count of all files in the folder; it is replaced below by
                 ' the count of loaded images.
-                intFileCnt = Directory.GetFiles(strFolder2).Length
+                intFileCnt = Directory.GetFiles(strFolder).Length
                 TextBox2.Text = intFileCnt
                 Label2.Text = "読込中"
                 Dim intCnt As Integer
                 intCnt = 0
 
-                dobj = New DirectoryInfo(strFolder2)
+                dobj = New DirectoryInfo(strFolder)
 
-                Dim strTitle2 As String
+                Dim strFileExt As String
                 For Each pobj As FileInfo In dobj.GetFiles()
-                    strTitle2 = pobj.Extension
-                    If strTitle2 = ".dcm" Or strTitle2 = ".DCM" Then
+                    strFileExt = pobj.Extension
+                    If strFileExt = ".dcm" Or strFileExt = ".DCM" Then
                         Call ConvDcmToBmp(pobj.FullName, pobj.Name)
                         intCnt = intCnt + 1
                         gintImageCnt = gintImageCnt + 1
-                    ElseIf strTitle2 = ".bmp" Or strTitle2 = ".jpg" Or strTitle2 = ".png" Or _
-                           strTitle2 = ".BMP" Or strTitle2 = ".JPG" Or strTitle2 = ".PNG" Then
+                    ElseIf strFileExt = ".bmp" Or strFileExt = ".jpg" Or strFileExt = ".png" Or _
+                           strFileExt = ".BMP" Or strFileExt = ".JPG" Or strFileExt = ".PNG" Then
                         ' Files in the working folder are not copied onto themselves.
-                        If strFolder2 = "C:\meldaria\bmpimage\" Then
+                        If strFolder = "C:\meldaria\bmpimage\" Then
                         Else
                             ' Overwrite is on, so a dropped file replaces any existing working
                             ' copy with the same name.
@@ -402,13 +399,13 @@ Partial Public Class FrmMain
                 intloop = 1
                 intstartImg = Val(TextBox1.Text & "")
 
-                Dim strTitle3 As String
+                Dim strBmpExt As String
                 Dim dobj3 As DirectoryInfo
                 dobj3 = New DirectoryInfo("C:\meldaria\bmpimage\")
                 For Each pobj3 As FileInfo In dobj3.GetFiles()
-                    strTitle3 = pobj3.Extension
-                    If strTitle3 = ".bmp" Or strTitle3 = ".jpg" Or strTitle3 = ".png" Or _
-                       strTitle3 = ".BMP" Or strTitle3 = ".JPG" Or strTitle3 = ".PNG" Then
+                    strBmpExt = pobj3.Extension
+                    If strBmpExt = ".bmp" Or strBmpExt = ".jpg" Or strBmpExt = ".png" Or _
+                       strBmpExt = ".BMP" Or strBmpExt = ".JPG" Or strBmpExt = ".PNG" Then
                         If gstrMode = "11" Then
                             If intloop = intstartImg Then
                                 Call DispOneImagePic2(pobj3.FullName)

@@ -365,40 +365,40 @@ Partial Public Class FrmMain
     '' 拡大表示関数
     Public Sub DispPic6toPic3(pstrPathFile As String)
         Dim g As Graphics 'フォームのGraphicsオブジェクト
-        Dim sngTatewPic3 As Long                                        'Picture ZOOM Y方向size'
-        Dim sngYokowPic3 As Long                                        'Picutre ZOOM X方向size'
-        Dim sngTatewPic6 As Long                                        'Picture ZOOM Y方向size'
-        Dim sngYokowPic6 As Long                                        'Picutre ZOOM X方向size'
-        Dim sngWX As Single                                             'window X size'
-        Dim sngWY As Single                                             'window Y size'
-        Dim sngHH As Single                                             'HEIGHT size'
+        Dim lngTatewPic3 As Long                                        'Picture ZOOM Y方向size'
+        Dim lngYokowPic3 As Long                                        'Picutre ZOOM X方向size'
+        Dim lngTatewPic6 As Long                                        'Picture ZOOM Y方向size'
+        Dim lngYokowPic6 As Long                                        'Picutre ZOOM X方向size'
+        Dim sngRatioW As Single                                         'X方向の倍率'
+        Dim sngRatioH As Single                                         'Y方向の倍率'
+        Dim sngRatio As Single                                          '倍率'
 
         With PictureBox6
             If .Image Is Nothing Then Exit Sub
         End With
 
-        sngYokowPic3 = PictureBox3.Width
-        sngTatewPic3 = PictureBox3.Height
-        sngYokowPic6 = PictureBox6.Width
-        sngTatewPic6 = PictureBox6.Height
+        lngYokowPic3 = PictureBox3.Width
+        lngTatewPic3 = PictureBox3.Height
+        lngYokowPic6 = PictureBox6.Width
+        lngTatewPic6 = PictureBox6.Height
 
         ' Fit ratio is the smaller of the two axis ratios. For example, a 500 by 400 pane and a
         ' 1000 by 600 source give 0.5 and 0.667, so 0.5 is used and the pane becomes 500 by 300.
-        sngWX = CSng(sngYokowPic3) / CSng(sngYokowPic6)
-        sngWY = CSng(sngTatewPic3) / CSng(sngTatewPic6)
-        sngHH = sngWX
-        If sngWX >= sngWY Then
-            sngHH = sngWY
+        sngRatioW = CSng(lngYokowPic3) / CSng(lngYokowPic6)
+        sngRatioH = CSng(lngTatewPic3) / CSng(lngTatewPic6)
+        sngRatio = sngRatioW
+        If sngRatioW >= sngRatioH Then
+            sngRatio = sngRatioH
         End If
         ' The mouse handlers divide by this ratio to map clicks back to source pixels. It is 0
         ' until this method has run once.
-        gsngRatioP3 = sngHH
+        gsngRatioP3 = sngRatio
 
         With PictureBox3
             .SizeMode = PictureBoxSizeMode.StretchImage            'SIZE MODE設定'
             ' The pane is shrunk to the scaled source size, so the limiting side fills exactly and
             ' the other side is smaller. The Button4 centring reads this size.
-            .Size = New Size(CInt(sngYokowPic6 * sngHH), CInt(sngTatewPic6 * sngHH)) 'PICTUREサイズを倍率変更後サイズに設定'
+            .Size = New Size(CInt(lngYokowPic6 * sngRatio), CInt(lngTatewPic6 * sngRatio)) 'PICTUREサイズを倍率変更後サイズに設定'
             ' The bitmap is the same size as the pane, so StretchImage draws it 1:1.
             .Image = New Bitmap(.Width, .Height)                  '表示用イメージの生成'
             g = Graphics.FromImage(.Image)
@@ -409,7 +409,7 @@ Partial Public Class FrmMain
             End With
             ' Scaling the Graphics lets DrawImage take the source's own size. For example, 1000 by
             ' 600 at 0.5 fills 500 by 300.
-            g.ScaleTransform(sngHH, sngHH)
+            g.ScaleTransform(sngRatio, sngRatio)
             g.DrawImage(PictureBox6.Image, 0, 0, PictureBox6.Width, PictureBox6.Height)
             g.Dispose()
 
@@ -421,35 +421,35 @@ Partial Public Class FrmMain
     '' 拡大表示関数
     Public Sub DispPic7toPic4(pstrPathFile As String)
         Dim g As Graphics 'フォームのGraphicsオブジェクト
-        Dim sngTatewPic4 As Long                                        'Picture ZOOM Y方向size'
-        Dim sngYokowPic4 As Long                                        'Picutre ZOOM X方向size'
-        Dim sngTatewPic7 As Long                                        'Picture ZOOM Y方向size'
-        Dim sngYokowPic7 As Long                                        'Picutre ZOOM X方向size'
-        Dim sngWX As Single                                             'window X size'
-        Dim sngWY As Single                                             'window Y size'
-        Dim sngHH As Single                                             'HEIGHT size'
+        Dim lngTatewPic4 As Long                                        'Picture ZOOM Y方向size'
+        Dim lngYokowPic4 As Long                                        'Picutre ZOOM X方向size'
+        Dim lngTatewPic7 As Long                                        'Picture ZOOM Y方向size'
+        Dim lngYokowPic7 As Long                                        'Picutre ZOOM X方向size'
+        Dim sngRatioW As Single                                         'X方向の倍率'
+        Dim sngRatioH As Single                                         'Y方向の倍率'
+        Dim sngRatio As Single                                          '倍率'
 
         With PictureBox7
             If .Image Is Nothing Then Exit Sub
         End With
 
-        sngYokowPic4 = PictureBox4.Width
-        sngTatewPic4 = PictureBox4.Height
-        sngYokowPic7 = PictureBox7.Width
-        sngTatewPic7 = PictureBox7.Height
+        lngYokowPic4 = PictureBox4.Width
+        lngTatewPic4 = PictureBox4.Height
+        lngYokowPic7 = PictureBox7.Width
+        lngTatewPic7 = PictureBox7.Height
 
-        sngWX = CSng(sngYokowPic4) / CSng(sngYokowPic7)
-        sngWY = CSng(sngTatewPic4) / CSng(sngTatewPic7)
-        sngHH = sngWX
-        If sngWX >= sngWY Then
-            sngHH = sngWY
+        sngRatioW = CSng(lngYokowPic4) / CSng(lngYokowPic7)
+        sngRatioH = CSng(lngTatewPic4) / CSng(lngTatewPic7)
+        sngRatio = sngRatioW
+        If sngRatioW >= sngRatioH Then
+            sngRatio = sngRatioH
         End If
 
-        gsngRatioP4 = sngHH
+        gsngRatioP4 = sngRatio
 
         With PictureBox4
             .SizeMode = PictureBoxSizeMode.StretchImage            'SIZE MODE設定'
-            .Size = New Size(CInt(sngYokowPic7 * sngHH), CInt(sngTatewPic7 * sngHH)) 'PICTUREサイズを倍率変更後サイズに設定'
+            .Size = New Size(CInt(lngYokowPic7 * sngRatio), CInt(lngTatewPic7 * sngRatio)) 'PICTUREサイズを倍率変更後サイズに設定'
             .Image = New Bitmap(.Width, .Height)                  '表示用イメージの生成'
             g = Graphics.FromImage(.Image)
             With g
@@ -457,7 +457,7 @@ Partial Public Class FrmMain
                 '変換マトリックスを単位行列に初期化する'
                 .ResetTransform()
             End With
-            g.ScaleTransform(sngHH, sngHH)
+            g.ScaleTransform(sngRatio, sngRatio)
             g.DrawImage(PictureBox7.Image, 0, 0, PictureBox7.Width, PictureBox7.Height)
             g.Dispose()
 
@@ -470,35 +470,35 @@ Partial Public Class FrmMain
     '' 拡大表示関数
     Public Sub DispPic8toPic5(pstrPathFile As String)
         Dim g As Graphics 'フォームのGraphicsオブジェクト
-        Dim sngTatewPic4 As Long                                        'Picture ZOOM Y方向size'
-        Dim sngYokowPic4 As Long                                        'Picutre ZOOM X方向size'
-        Dim sngTatewPic8 As Long                                        'Picture ZOOM Y方向size'
-        Dim sngYokowPic8 As Long                                        'Picutre ZOOM X方向size'
-        Dim sngWX As Single                                             'window X size'
-        Dim sngWY As Single                                             'window Y size'
-        Dim sngHH As Single                                             'HEIGHT size'
+        Dim lngTatewPic5 As Long                                        'Picture ZOOM Y方向size'
+        Dim lngYokowPic5 As Long                                        'Picutre ZOOM X方向size'
+        Dim lngTatewPic8 As Long                                        'Picture ZOOM Y方向size'
+        Dim lngYokowPic8 As Long                                        'Picutre ZOOM X方向size'
+        Dim sngRatioW As Single                                         'X方向の倍率'
+        Dim sngRatioH As Single                                         'Y方向の倍率'
+        Dim sngRatio As Single                                          '倍率'
 
         With PictureBox8
             If .Image Is Nothing Then Exit Sub
         End With
 
-        sngYokowPic4 = PictureBox5.Width
-        sngTatewPic4 = PictureBox5.Height
-        sngYokowPic8 = PictureBox8.Width
-        sngTatewPic8 = PictureBox8.Height
+        lngYokowPic5 = PictureBox5.Width
+        lngTatewPic5 = PictureBox5.Height
+        lngYokowPic8 = PictureBox8.Width
+        lngTatewPic8 = PictureBox8.Height
 
-        sngWX = CSng(sngYokowPic4) / CSng(sngYokowPic8)
-        sngWY = CSng(sngTatewPic4) / CSng(sngTatewPic8)
-        sngHH = sngWX
-        If sngWX >= sngWY Then
-            sngHH = sngWY
+        sngRatioW = CSng(lngYokowPic5) / CSng(lngYokowPic8)
+        sngRatioH = CSng(lngTatewPic5) / CSng(lngTatewPic8)
+        sngRatio = sngRatioW
+        If sngRatioW >= sngRatioH Then
+            sngRatio = sngRatioH
         End If
 
-        gsngRatioP5 = sngHH
+        gsngRatioP5 = sngRatio
 
         With PictureBox5
             .SizeMode = PictureBoxSizeMode.StretchImage            'SIZE MODE設定'
-            .Size = New Size(CInt(sngYokowPic8 * sngHH), CInt(sngTatewPic8 * sngHH)) 'PICTUREサイズを倍率変更後サイズに設定'
+            .Size = New Size(CInt(lngYokowPic8 * sngRatio), CInt(lngTatewPic8 * sngRatio)) 'PICTUREサイズを倍率変更後サイズに設定'
             .Image = New Bitmap(.Width, .Height)                  '表示用イメージの生成'
             g = Graphics.FromImage(.Image)
             With g
@@ -506,7 +506,7 @@ Partial Public Class FrmMain
                 '変換マトリックスを単位行列に初期化する'
                 .ResetTransform()
             End With
-            g.ScaleTransform(sngHH, sngHH)
+            g.ScaleTransform(sngRatio, sngRatio)
             g.DrawImage(PictureBox8.Image, 0, 0, PictureBox8.Width, PictureBox8.Height)
             g.Dispose()
 

@@ -13,33 +13,33 @@ Partial Public Class FrmMain
     ''' </summary>
     Public Sub CopyFilesTotempimage(ByVal pstrPicNo As String)
         Dim di As DirectoryInfo
-        Dim filesize As Integer
-        Dim lngNowPos As Integer
+        Dim intFileCnt As Integer
+        Dim intNowPos As Integer
 
-        Dim gstrImaKbn As String
-        Dim files_cnt As Integer = 0
+        Dim strExt As String
+        Dim intCopyPos As Integer = 0
 
         Select Case pstrPicNo
             Case "Pic01"
-                files_cnt = CInt(Val(TextBox1.Text & ""))
+                intCopyPos = CInt(Val(TextBox1.Text & ""))
             Case "Pic03"
-                files_cnt = CInt(Val(TextBox1.Text & "") + 1)
+                intCopyPos = CInt(Val(TextBox1.Text & "") + 1)
             Case "Pic04"
-                files_cnt = CInt(Val(TextBox1.Text & "") + 2)
+                intCopyPos = CInt(Val(TextBox1.Text & "") + 2)
             Case "Pic05"
-                files_cnt = CInt(Val(TextBox1.Text & "") + 3)
+                intCopyPos = CInt(Val(TextBox1.Text & "") + 3)
         End Select
 
         ' Val gives 0 for empty or non-numeric text, so Pic01 stops here. Pic03 to Pic05 still get
         ' 1 to 3 and copy one of the first images.
-        If files_cnt <= 0 Then Exit Sub
+        If intCopyPos <= 0 Then Exit Sub
 
-        lngNowPos = 1
+        intNowPos = 1
         ' コピー元のディレクトリ
         di = New DirectoryInfo("C:\meldaria\bmpimage\")
         Dim fi2 As FileInfo
         For Each fi2 In di.GetFiles
-            gstrImaKbn = fi2.Extension
+            strExt = fi2.Extension
             ' Only all-lower or all-upper .bmp, .jpg and .png files pass. Other files, including
             ' mixed case such as .Jpg, are skipped and do not count toward the position.
             Select Case fi2.Extension
@@ -51,21 +51,21 @@ Partial Public Class FrmMain
 
             ' The equality test means at most one file is copied per call. Positions follow the
             ' order in which GetFiles returns the files.
-            If files_cnt = lngNowPos Then
+            If intCopyPos = intNowPos Then
                 ' The name is SC, the running save number, the 14-digit yyyyMMddHHmmss stamp and
                 ' the source extension, for example SC3 + stamp + .jpg. The counter keeps two
                 ' copies made in the same second apart. File.Copy does not overwrite and throws if
                 ' the name already exists.
-                System.IO.File.Copy(fi2.FullName, "C:\meldaria\tempimage\" & "SC" & gintSaveNo & Format(Now(), "yyyyMMddHHmmss") & gstrImaKbn)
+                System.IO.File.Copy(fi2.FullName, "C:\meldaria\tempimage\" & "SC" & gintSaveNo & Format(Now(), "yyyyMMddHHmmss") & strExt)
                 gintSaveNo = gintSaveNo + 1
             End If
-            lngNowPos = lngNowPos + 1
+            intNowPos = intNowPos + 1
         Next
-        ' This counts every file now in the work folder, of any type, not bytes. The count is what
-        ' TextBox6 shows.
-        filesize = New DirectoryInfo("C:\meldaria\tempimage\").GetFiles().Length
+        ' This counts every file now in the work folder, of any type. The count is what TextBox6
+        ' shows.
+        intFileCnt = New DirectoryInfo("C:\meldaria\tempimage\").GetFiles().Length
 
-        TextBox6.Text = filesize
+        TextBox6.Text = intFileCnt
 
     End Sub
 

@@ -33,18 +33,18 @@ Partial Public Class FrmMain
         Dim SavePath As String
 
         Dim intImageCnt As Integer
-        Dim strFiles() As String
+        Dim strPathParts() As String
         Dim i As Integer
         Dim intCnt As Integer
-        Dim WitdhMode As Integer
+        Dim intMaxWidth As Integer
 
         Dim strExt As String
 
-        Dim strY As Integer
+        Dim intMaxHeight As Integer
 
         '最大サイズ設定
-        WitdhMode = Me.Width - 160
-        strY = Me.Height - 42
+        intMaxWidth = Me.Width - 160
+        intMaxHeight = Me.Height - 42
 
         Dim objDlg As New OpenFileDialog
 
@@ -56,15 +56,15 @@ Partial Public Class FrmMain
             .RestoreDirectory = True
 
             If objDlg.ShowDialog() = Windows.Forms.DialogResult.OK Then
-                Dim strFolder As String = objDlg.FileName
+                Dim strFileName As String = objDlg.FileName
 
                 ' Rebuilds the folder from every path segment but the last, keeping a trailing
                 ' backslash, for example "C:\img\a.dcm" gives "C:\img\".
-                strFiles = strFolder.Split("\"c, "/"c)
+                strPathParts = strFileName.Split("\"c, "/"c)
 
-                If strFiles.GetLowerBound(0) < strFiles.GetUpperBound(0) Then
-                    For i = strFiles.GetLowerBound(0) To strFiles.GetUpperBound(0) - 1
-                        OrgPath = OrgPath & strFiles(i) & "\"
+                If strPathParts.GetLowerBound(0) < strPathParts.GetUpperBound(0) Then
+                    For i = strPathParts.GetLowerBound(0) To strPathParts.GetUpperBound(0) - 1
+                        OrgPath = OrgPath & strPathParts(i) & "\"
                     Next
                 End If
 
@@ -143,15 +143,12 @@ Partial Public Class FrmMain
         '一時フォルダの生成
         SavePath = "C:\meldaria\temp"
         System.IO.Directory.CreateDirectory(SavePath & "\")
-        Dim strFullName1 As String
-        strFullName1 = ""
         '出力パス
         If OrgPath <> "C:\meldaria\bmpimage\" Then
 
             Call DeleteFiles("C:\meldaria\bmpimage")
 
         End If
-        strFullName1 = OrgPath
         ' Clears rows 1 to 1200 and columns 1 to 200, so gstrPatZoku must be dimensioned at least
         ' that large. Index 0 is left as it was.
         For i = 1 To 1200
@@ -163,11 +160,11 @@ Partial Public Class FrmMain
         gintImageCnt = 1
         ' This counts every file in the folder, image or not, so it is only an upper bound. It is
         ' replaced by the real count after the loop.
-        intImageCnt = System.IO.Directory.GetFiles(strFullName1).Length
+        intImageCnt = System.IO.Directory.GetFiles(OrgPath).Length
         TextBox2.Text = intImageCnt
         Label2.Text = "読込中"
         intCnt = 0
-        Dim dir As DirectoryInfo = New DirectoryInfo(strFullName1)
+        Dim dir As DirectoryInfo = New DirectoryInfo(OrgPath)
         Dim fiListA As FileInfo
         For Each fiListA In dir.GetFiles()
             strExt = fiListA.Extension
@@ -240,11 +237,11 @@ Partial Public Class FrmMain
                         intX = PictureBox1.Width
                         intY = PictureBox1.Height
                         ' Centres the image in the pane. For example, a 1000-wide form gives
-                        ' WitdhMode 840, so a 600-wide image gets Left 146 + 120 = 266. A 700-high
-                        ' form gives strY 658, so a 400-high image gets Top 3 + 129 = 132. The
+                        ' intMaxWidth 840, so a 600-wide image gets Left 146 + 120 = 266. A 700-high
+                        ' form gives intMaxHeight 658, so a 400-high image gets Top 3 + 129 = 132. The
                         ' division yields a Double that is rounded when stored in Left or Top.
-                        PictureBox1.Left = 146 + ((WitdhMode - intX) / 2)
-                        PictureBox1.Top = 3 + (((strY) - intY) / 2)
+                        PictureBox1.Left = 146 + ((intMaxWidth - intX) / 2)
+                        PictureBox1.Top = 3 + (((intMaxHeight) - intY) / 2)
                     End If
                     ' iPagemode counts every image file, shown or not, so it stays equal to the
                     ' file's 1-based position. Files skipped by the extension test do not advance
@@ -259,8 +256,8 @@ Partial Public Class FrmMain
                         Dim intY As Integer
                         intX = PictureBox1.Width
                         intY = PictureBox1.Height
-                        PictureBox1.Left = 146 + (((WitdhMode / 2) - intX) / 2)
-                        PictureBox1.Top = 3 + (((strY) - intY) / 2)
+                        PictureBox1.Left = 146 + (((intMaxWidth / 2) - intX) / 2)
+                        PictureBox1.Top = 3 + (((intMaxHeight) - intY) / 2)
                     End If
                     If iPagemode = iPageno + 1 Then
                         DispOneImagePic6(fiListB.FullName)
@@ -270,8 +267,8 @@ Partial Public Class FrmMain
                         intX = PictureBox3.Width
                         intY = PictureBox3.Height
                         ' Same as the left pane, shifted right by half the usable width.
-                        PictureBox3.Left = 146 + (((WitdhMode / 2) - intX) / 2) + (WitdhMode / 2)
-                        PictureBox3.Top = 3 + (((strY) - intY) / 2)
+                        PictureBox3.Left = 146 + (((intMaxWidth / 2) - intX) / 2) + (intMaxWidth / 2)
+                        PictureBox3.Top = 3 + (((intMaxHeight) - intY) / 2)
                     End If
                     iPagemode = iPagemode + 1
                 Case "12"
@@ -282,8 +279,8 @@ Partial Public Class FrmMain
                         Dim intY As Integer
                         intX = PictureBox1.Width
                         intY = PictureBox1.Height
-                        PictureBox1.Left = 146 + ((WitdhMode - intX) / 2)
-                        PictureBox1.Top = 3 + (((strY / 2) - intY) / 2)
+                        PictureBox1.Left = 146 + ((intMaxWidth - intX) / 2)
+                        PictureBox1.Top = 3 + (((intMaxHeight / 2) - intY) / 2)
                     End If
                     If iPagemode = iPageno + 1 Then
                         DispOneImagePic6(fiListB.FullName)
@@ -292,8 +289,8 @@ Partial Public Class FrmMain
                         Dim intY As Integer
                         intX = PictureBox3.Width
                         intY = PictureBox3.Height
-                        PictureBox3.Left = 146 + ((WitdhMode - intX) / 2)
-                        PictureBox3.Top = 3 + (((strY / 2) - intY) / 2) + (strY / 2)
+                        PictureBox3.Left = 146 + ((intMaxWidth - intX) / 2)
+                        PictureBox3.Top = 3 + (((intMaxHeight / 2) - intY) / 2) + (intMaxHeight / 2)
                     End If
                     iPagemode = iPagemode + 1
                 Case "22"
@@ -304,8 +301,8 @@ Partial Public Class FrmMain
                         Dim intY As Integer
                         intX = PictureBox1.Width
                         intY = PictureBox1.Height
-                        PictureBox1.Left = 146 + (((WitdhMode / 2) - intX) / 2)
-                        PictureBox1.Top = 3 + (((strY / 2) - intY) / 2)
+                        PictureBox1.Left = 146 + (((intMaxWidth / 2) - intX) / 2)
+                        PictureBox1.Top = 3 + (((intMaxHeight / 2) - intY) / 2)
                     End If
                     If iPagemode = iPageno + 1 Then
                         DispOneImagePic6(fiListB.FullName)
@@ -314,8 +311,8 @@ Partial Public Class FrmMain
                         Dim intY As Integer
                         intX = PictureBox3.Width
                         intY = PictureBox3.Height
-                        PictureBox3.Left = 146 + (((WitdhMode / 2) - intX) / 2) + (WitdhMode / 2)
-                        PictureBox3.Top = 3 + (((strY / 2) - intY) / 2)
+                        PictureBox3.Left = 146 + (((intMaxWidth / 2) - intX) / 2) + (intMaxWidth / 2)
+                        PictureBox3.Top = 3 + (((intMaxHeight / 2) - intY) / 2)
                     End If
                     If iPagemode = iPageno + 2 Then
                         DispOneImagePic7(fiListB.FullName)
@@ -324,8 +321,8 @@ Partial Public Class FrmMain
                         Dim intY As Integer
                         intX = PictureBox4.Width
                         intY = PictureBox4.Height
-                        PictureBox4.Left = 146 + (((WitdhMode / 2) - intX) / 2)
-                        PictureBox4.Top = 3 + (((strY / 2) - intY) / 2) + (strY / 2)
+                        PictureBox4.Left = 146 + (((intMaxWidth / 2) - intX) / 2)
+                        PictureBox4.Top = 3 + (((intMaxHeight / 2) - intY) / 2) + (intMaxHeight / 2)
                     End If
                     If iPagemode = iPageno + 3 Then
                         DispOneImagePic8(fiListB.FullName)
@@ -334,8 +331,8 @@ Partial Public Class FrmMain
                         Dim intY As Integer
                         intX = PictureBox5.Width
                         intY = PictureBox5.Height
-                        PictureBox5.Left = 146 + (((WitdhMode / 2) - intX) / 2) + (WitdhMode / 2)
-                        PictureBox5.Top = 3 + (((strY / 2) - intY) / 2) + (strY / 2)
+                        PictureBox5.Left = 146 + (((intMaxWidth / 2) - intX) / 2) + (intMaxWidth / 2)
+                        PictureBox5.Top = 3 + (((intMaxHeight / 2) - intY) / 2) + (intMaxHeight / 2)
                     End If
                     iPagemode = iPagemode + 1
             End Select
