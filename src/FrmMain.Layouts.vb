@@ -390,8 +390,7 @@ Partial Public Class FrmMain
         If sngRatioW >= sngRatioH Then
             sngRatio = sngRatioH
         End If
-        ' The mouse handlers divide by this ratio to map clicks back to source pixels. It is 0
-        ' until this method has run once.
+        ' The mouse handlers divide by this ratio to map clicks back to source pixels.
         gsngRatioP3 = sngRatio
 
         With PictureBox3
